@@ -1674,6 +1674,7 @@ Public Class CDSO
             Dim cmd, sRead, sB, sG, sR As String
             cmd = ":DISP:COL?"
             SendCmd(cmd, False)
+            moRS232.Read(6)
             sRead = moRS232.InputStreamString
             moRS232.ClearInputBuffer()
             ' The reply is read as six hex digits in red, green, blue order. The bytes are stored
@@ -1797,9 +1798,9 @@ Public Class CDSO
         mS.Seek(0, SeekOrigin.Begin)
         ' With InkSave a different 118-byte header is used, and the display color is read first.
         If InkSave Then
-            Array.Copy(My.Resources.FW1KImageInkSave, byteRe, 118)
+            Array.Copy(My.Resources.FW1KImageInkSave, m_byteHead, 118)
             Read1KColor()
-            mS.Write(byteRe, 0, 118)
+            mS.Write(m_byteHead, 0, 118)
         Else
             mS.Write(My.Resources.FW1KImage, 0, 118)
         End If
