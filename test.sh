@@ -3,10 +3,15 @@
 set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build FVC.slnx -nologo -v q
+sh stubs/scope.sh config tests/bin
+export MONO_CONFIG=$PWD/tests/bin/mono.config
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-mono "$runner" tests/bin/Debug/net48/Tests.dll -parallel none -xml tests/bin/results.xml | tee tests/bin/results.txt
+run=()
+[ -n "${DISPLAY:-}" ] || run=(xvfb-run -a -s "-screen 0 1280x1024x24")
+"${run[@]}" mono "$runner" tests/bin/Debug/net48/Tests.dll -parallel none -xml tests/bin/results.xml | tee tests/bin/results.txt || status=$?
 python3 - <<'PY'
 import xml.etree.ElementTree as E
 a = E.parse('tests/bin/results.xml').getroot().find('assembly')
 print(f"{int(a.get('passed'))} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed, {a.get('skipped')} skipped")
 PY
+exit ${status:-0}

@@ -116,7 +116,6 @@ Friend Class CRS232
     ''' </summary>
     Public Function Read(ByVal n As Integer) As Integer
         Dim watch As Stopwatch = Stopwatch.StartNew()
-        Fill()
         Do While m_count < n
             If watch.ElapsedMilliseconds > Timeout Then Throw New FVC2.IOTimeoutException()
             Thread.Sleep(1)
@@ -160,6 +159,8 @@ Friend Class CRS232
                 n = 0
             End Try
             m_count += n
+            ' A short pause lets the sender refill the port before the buffer counts as complete.
+            If m_port.BytesToRead = 0 Then Thread.Sleep(1)
             n = Math.Min(m_port.BytesToRead, ReadBufferSize - m_count)
         Loop
     End Sub
