@@ -16,13 +16,44 @@ Partial Public Class frmGDS
     Dim capturer As CapturerClass = New CapturerClass
 #Region " 变量 "
 #Region " DSO "
-    ''' <summary>
-    ''' Holds a pair of point indices. Nothing here enforces minPoint &lt;= maxPoint.
-    ''' </summary>
-    Structure XRange
-        Dim maxPoint As Integer
-        Dim minPoint As Integer
-    End Structure
+    ' XRange values are indexes into waveDSO.XAxes, in the designer's order.
+    Enum XRange
+        X_250 = 0
+        X_500 = 1
+        X_1000 = 2
+        X_1250 = 3
+        X_2500 = 4
+        X_4000 = 5
+        X_5000 = 6
+        X_6250 = 7
+        X_10000 = 8
+        X_12500 = 9
+        X_25000 = 10
+        X_Room = 11
+        X_1M = 12
+        X_2M = 13
+    End Enum
+    ' WorkItem values are the tabDSO page indexes; each must stay a single digit (see GetMsg).
+    Enum WorkItem
+        g_Connect = 0
+        g_ReadImg = 1
+        g_ReadData = 2
+        g_Command = 3
+        g_LongMemory = 4
+    End Enum
+    Enum Mode
+        IdleMode = 0
+        HideMode = 1
+    End Enum
+    Enum Direction
+        g_Left = 0
+        g_Right = 1
+    End Enum
+    Enum UnitType
+        g_Freq = 0
+        g_Sec = 1
+        g_Vol = 2
+    End Enum
 
     ' String/Message
     Dim g_strMsg(100) As String

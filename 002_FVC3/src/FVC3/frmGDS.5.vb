@@ -311,35 +311,35 @@ Partial Class frmGDS
                     End If
 
                     If g_DSO.manufacture = "GW" Then
-                        If g_DSO.getDSOType = DSOInterface.CDSO.DSOType.GDS_3K2H Then
+                        If g_DSO.getDSOType = DSOInterface.CDSO.DSOType.DSO3K2H Then
                             imgVirtual.Image = My.Resources.GDS_3K2H
-                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.GDS_3K4H Then
+                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.DSO3K4H Then
                             imgVirtual.Image = My.Resources.GDS_3K4H
-                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.GDS_1KA Or g_DSO.getDSOType = DSOInterface.CDSO.DSOType.GDS_1KU Then
+                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.DSO1KA Or g_DSO.getDSOType = DSOInterface.CDSO.DSOType.DSO1KU Then
                             imgVirtual.Image = My.Resources.GDS_1KAU
                         Else
                             imgVirtual.Image = My.Resources.GDS
                         End If
                     ElseIf g_DSO.manufacture = "NF" Then
-                        If g_DSO.getDSOType = DSOInterface.CDSO.DSOType.GDS_3K2H Then
+                        If g_DSO.getDSOType = DSOInterface.CDSO.DSOType.DSO3K2H Then
                             imgVirtual.Image = My.Resources.NF_3K2H
-                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.GDS_3K4H Then
+                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.DSO3K4H Then
                             imgVirtual.Image = My.Resources.NF_3K4H
-                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.FDS_3K2H Then
+                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.NF3K2H Then
                             imgVirtual.Image = My.Resources.NF_3K2H
-                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.FDS_3K4H Then
+                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.NF3K4H Then
                             imgVirtual.Image = My.Resources.NF_3K4H
                         Else
                             imgVirtual.Image = My.Resources.Freewave
                         End If
                     Else
-                        If g_DSO.getDSOType = DSOInterface.CDSO.DSOType.VDS_3K2H Then
+                        If g_DSO.getDSOType = DSOInterface.CDSO.DSOType.FW3K2H Then
                             imgVirtual.Image = My.Resources.Freewave_3K2H
-                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.GDS_3K4H Then
+                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.FW3k4H Then
                             imgVirtual.Image = My.Resources.Freewave_3K4H
-                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.VDS_1KA Then
+                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.FW1KAU Then
                             imgVirtual.Image = My.Resources.Freewave_1KAU
-                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.VDS_1KU Then
+                        ElseIf g_DSO.getDSOType = DSOInterface.CDSO.DSOType.FW1KU Then
                             imgVirtual.Image = My.Resources.Freewave_1KAU
                         Else
                             imgVirtual.Image = My.Resources.Freewave

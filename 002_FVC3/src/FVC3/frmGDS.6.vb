@@ -12,7 +12,7 @@ Namespace FVC3
 Partial Public Class frmGDS
     Inherits System.Windows.Forms.Form
 
-    Private d As System.Drawing.Point
+    Private a, b, c, d, f, g As System.Drawing.Point
 
     Private Sub StopReadData()
         Try

@@ -439,9 +439,9 @@ Partial Public Class frmGDS
 
         ' Realigns the stored position with the source before shifting, so the track bar offset
         ' starts from the scope's own position.
-        iPos = CInt(g_TraceCollection(index + 1).GetSourcePos)
+        iPos = CInt(g_TraceCollection(index + 1).SourcePos)
         If g_TraceCollection(index + 1).Pos <> iPos Then
-            g_TraceCollection(index + 1).SetPos(iPos)
+            g_TraceCollection(index + 1).Pos = iPos
         End If
         ' In same-as-scope mode, the time base is forced to follow the scope too.
         If cbSameAsScope.Checked Then cbTimeBase.Checked = True

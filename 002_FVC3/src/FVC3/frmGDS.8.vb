@@ -44,8 +44,8 @@ Partial Public Class frmGDS
             ' With cbPosition checked, each trace's stored offset is overwritten with its source
             ' position, so earlier manual moves are lost.
             If cbPosition.Checked = True Then
-                j = g_TraceCollection(i + 1).GetSourcePos
-                g_TraceCollection(i + 1).SetPos(j)
+                j = g_TraceCollection(i + 1).SourcePos
+                g_TraceCollection(i + 1).Pos = j
             Else
                 j = g_TraceCollection(i + 1).Pos
             End If

@@ -34,7 +34,6 @@ Partial Public Class frmGDS
     ''' </summary>
     Private ReadThread As Thread            'Condition Read Thread
     Private WaitThread As Thread            'for DSO Read thread
-    Private Encoder As CRecorder            'for Video Record
 
     ''' <summary>
     ''' WithEvents wires every Handles g_DSO.* method to whatever CDSO object is assigned here.
@@ -47,7 +46,7 @@ Partial Public Class frmGDS
     ''' </summary>
     Public g_iSelectDSO As Integer                  'Current Selecated DSO Index
     Private g_iWorkItem As WorkItem   'Working Status
-    Private g_DSOMode As Boolean                'Working Mode
+    Private g_DSOMode As Mode                   'Working Mode
     ''' <summary>
     ''' This is Public as well, so any class holding a reference to this form can change it, not
     ''' just this form.
