@@ -1,0 +1,94 @@
+Imports System.Reflection
+Imports System.Threading
+Imports System.Windows.Forms
+
+''' <summary>
+''' The app's main window, built by the program's own start path (My.MyApplication) on a thread
+''' of its own, against the stand-in instrument of one family; the test drives it by its controls.
+''' </summary>
+Public Class AppUnderTest
+    Const Any As BindingFlags = BindingFlags.Public Or BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.IgnoreCase
+    Public Form As FVC3.frmGDS
+    Public Scope As Scope
+
+    ''' <summary>Runs body on a new STA thread with the main window shown.</summary>
+    Public Shared Sub Run(ByVal family As String, ByVal body As Action(Of AppUnderTest))
+        Dim err As Runtime.ExceptionServices.ExceptionDispatchInfo = Nothing
+        Dim t As New Thread(
+            Sub()
+                Try
+                    Using s As New Scope(family)
+                        Dim app As New AppUnderTest With {.Scope = s}
+                        Dim myApp = GetType(FVC3.frmGDS).Assembly.GetType("My.MyApplication")
+                        Dim instance = Activator.CreateInstance(myApp, True)
+                        myApp.GetMethod("OnCreateMainForm", Any).Invoke(instance, Nothing)
+                        app.Form = CType(myApp.GetProperty("MainForm", Any).GetValue(instance), FVC3.frmGDS)
+                        app.Form.Show()
+                        Try
+                            body(app)
+                        Finally
+                            app.Form.Dispose()
+                        End Try
+                    End Using
+                Catch ex As Exception
+                    err = Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(If(TypeOf ex Is TargetInvocationException, ex.InnerException, ex))
+                End Try
+            End Sub)
+        t.SetApartmentState(ApartmentState.STA)
+        t.Start()
+        t.Join()
+        If err IsNot Nothing Then err.Throw()
+    End Sub
+
+    ''' <summary>A control, field or property of the main window by its name.</summary>
+    Public Function Item(ByVal name As String) As Object
+        Dim p = GetType(FVC3.frmGDS).GetProperty(name, Any)
+        If p IsNot Nothing Then Return p.GetValue(Form)
+        Return GetType(FVC3.frmGDS).GetField(name, Any).GetValue(Form)
+    End Function
+
+    ''' <summary>Calls a method of the main window.</summary>
+    Public Function [Call](ByVal name As String, ByVal ParamArray args() As Object) As Object
+        Try
+            Return GetType(FVC3.frmGDS).GetMethod(name, Any).Invoke(Form, args)
+        Catch ex As TargetInvocationException
+            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+            Return Nothing
+        End Try
+    End Function
+
+    ''' <summary>Clicks a control, as a user does, by raising its Click event.</summary>
+    Public Sub Click(ByVal name As String)
+        Dim c = CType(Item(name), Control)
+        c.GetType().GetMethod("OnClick", Any).Invoke(c, {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Lets the window work until the condition holds; fails after the timeout.</summary>
+    Public Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 20)
+        Dim until = Now.AddSeconds(seconds)
+        Do Until condition()
+            If Now > until Then Throw New TimeoutException("condition not met")
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next modal window that opens (a file dialog, message box or other dialog)
+    ''' with the action, from a timer that runs while that window's loop runs.
+    ''' </summary>
+    Public Sub Answer(ByVal action As Action(Of Form))
+        Dim timer As New Windows.Forms.Timer With {.Interval = 200}
+        AddHandler timer.Tick,
+            Sub()
+                For Each f As Form In Application.OpenForms
+                    If f IsNot Form AndAlso f.Modal Then
+                        timer.Stop()
+                        action(f)
+                        Exit For
+                    End If
+                Next
+            End Sub
+        timer.Start()
+    End Sub
+End Class
