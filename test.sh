@@ -4,7 +4,7 @@ set -euo pipefail
 cd "$(dirname "$0")"
 dotnet build FVC.slnx -nologo -v q
 sh stubs/scope.sh config tests/bin
-export MONO_CONFIG=$PWD/tests/bin/mono.config
+export MONO_CONFIG=$PWD/tests/bin/mono.config MONO_REGISTRY_PATH=$PWD/tests/bin/registry
 runner=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
 run=()
 [ -n "${DISPLAY:-}" ] || run=(xvfb-run -a -s "-screen 0 1280x1024x24")
