@@ -311,8 +311,7 @@ Repeat:
     End Sub
 
     ''' <summary>
-    ''' Same row handling as SendCmd, but a single pass on the calling thread, without the #DLY and
-    ''' :AUT waits on Set rows.
+    ''' Same row handling as SendCmd, but a single pass on the calling thread, without the :AUT wait.
     ''' </summary>
     Private Sub pbRunCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbRunCmd.Click
         Dim i As Integer
@@ -346,7 +345,12 @@ Repeat:
                     g_DSO.SendCmd(strCMD, False, Nothing)
                 ElseIf lsvCmd.Items(i).SubItems(2).Text = "Set" Then
                     strCMD = lsvCmd.Items(i).SubItems(0).Text & " " & lsvCmd.Items(i).SubItems(1).Text
-                    g_DSO.SendCmd(strCMD, False, Nothing)
+                    ' A Set row for #DLY is never sent: its value is the pause in milliseconds.
+                    If lsvCmd.Items(i).SubItems(0).Text = "#DLY" Then
+                        System.Threading.Thread.Sleep(CInt(lsvCmd.Items(i).SubItems(1).Text))
+                    Else
+                        g_DSO.SendCmd(strCMD, False, Nothing)
+                    End If
                 ElseIf lsvCmd.Items(i).SubItems(2).Text = "System" Then
                     strCMD = lsvCmd.Items(i).SubItems(0).Text
                     If strCMD = "#DLY" Then
@@ -512,7 +516,7 @@ Repeat:
     ''' </summary>
     Private Sub lsvCmd_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lsvCmd.SelectedIndexChanged
         Try
-            If lsvCmd.FocusedItem.Index > 0 Then
+            If lsvCmd.FocusedItem.Index >= 0 Then
                 g_iSelectItem = lsvCmd.FocusedItem.Index
             End If
         Catch ex As Exception
@@ -522,8 +526,8 @@ Repeat:
     End Sub
 
     Private Sub lblGW_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblGW.LinkClicked
-        ' LinkData is handed to the shell, which opens it with its default handler.
-        System.Diagnostics.Process.Start(e.Link.LinkData.ToString())
+        ' The link text is handed to the shell, which opens it with its default handler.
+        System.Diagnostics.Process.Start(lblGW.Text)
         lblGW.LinkVisited = True
     End Sub
 
@@ -539,7 +543,7 @@ Repeat:
         strTip = lsvCmd.FocusedItem.SubItems(2).Text
         strCmd = lsvCmd.FocusedItem.SubItems(0).Text
         If strTip = "Query" Then
-            ReadCmd(strCmd)
+            ReadCmd2(strCmd)
             If lblCmdTip.Text <> "NR4" Then
                 lsvCmd.FocusedItem.SubItems(1).Text = InputBox("Set Value", "")
                 lsvCmd.FocusedItem.SubItems(2).Text = "Set"
