@@ -91,4 +91,28 @@ Public Class AppUnderTest
             End Sub
         timer.Start()
     End Sub
+
+    ' ---- Added for the Command tab tests ----
+
+    ''' <summary>Raises an event of a control through its On... method, e.g. Raise("treeCmd", "OnDoubleClick", EventArgs.Empty).</summary>
+    Public Sub Raise(ByVal name As String, ByVal onEvent As String, ByVal e As EventArgs)
+        Dim c = Item(name)
+        Try
+            c.GetType().GetMethod(onEvent, Any).Invoke(c, {e})
+        Catch ex As TargetInvocationException
+            Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next modal window by typing text into its text box (an input box) or editable
+    ''' combo box (a file dialog's file name) and pressing its accept button.
+    ''' </summary>
+    Public Sub AnswerText(ByVal text As String)
+        Answer(Sub(f)
+                   f.Controls.Cast(Of Control).First(Function(c) TypeOf c Is TextBox OrElse
+                       (c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)).Text = text
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub)
+    End Sub
 End Class
