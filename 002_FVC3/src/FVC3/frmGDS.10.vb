@@ -839,6 +839,8 @@ Repeat:
                 ' count.
                 g_iDataCnt = 0
                 pbClrCmd_Click(Nothing, Nothing)
+            Case WorkItem.g_LongMemory
+                DeleteLongMemory()
         End Select
     End Sub
 

@@ -464,7 +464,43 @@ Partial Public Class frmGDS
     End Sub
 
 
-    Private Sub pbOriginal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    ''' <summary>
+    ''' Re-plots the traces, which resets the ranges that zoom, pan and range changed, and undoes
+    ''' the Cursor, Zoom and Pan modes.
+    ''' </summary>
+    Private Sub pbOriginal_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbOriginal.Click
+        For Each t As CTrace In g_LMTraceCollection
+            PlotLMCH(t)
+        Next
+        waveLongMemory.Cursors(0).Visible = False
+        waveLongMemory.Cursors(1).Visible = False
+        lblDelta.Visible = False
+        waveLongMemory.InteractionModeDefault = GraphDefaultInteractionMode.ZoomXY
+    End Sub
+
+    ''' <summary>
+    ''' Loads a long-memory CSV, as pbLoadData does on the data tab, and plots it on its channel.
+    ''' </summary>
+    Private Sub pbLMLoad_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbLMLoad.Click
+        Dim newTrace As CTrace
+        Try
+            dlgOpen.FileName = ""
+            dlgOpen.Filter = "CSV (*.csv)|*.csv"
+            dlgOpen.ShowDialog()
+            If dlgOpen.FileName.Length = 0 Then Exit Sub
+            newTrace = New CTrace(dlgOpen.FileName, Me)
+            g_LMTraceCollection.Add(newTrace)
+            PlotLMCH(newTrace)
+            waveLongMemory.XAxes(0).Visible = True
+            pbSave.Enabled = True
+            pbDelete.Enabled = True
+        Catch ex As Exception
+            MessageBox.Show(ex.Message)
+        End Try
+    End Sub
+
+    Private Sub g_DSO_ReadDataEvent(ByVal progress As Double, ByVal ch As String) Handles g_DSO.ReadDataEvent
+        SetLMProgress(ch, CInt(progress))
     End Sub
 
     ''' <summary>
@@ -564,7 +600,7 @@ Partial Public Class frmGDS
                 File.Delete("~tmp")
                 WaitThread = New Thread(AddressOf WaitInput)
                 WaitThread.Start()
-                dlgMsg.ShowDialog()
+                dlgMsg.ShowDialog(Me)
             End If
 
 
@@ -655,6 +691,7 @@ Partial Public Class frmGDS
             g_iTrig = 2
             t = ":RUN"
             g_DSO.SendCmd(t, False)
+            pbRead.Enabled = True
 
         End If
         g_DSO.Close()
