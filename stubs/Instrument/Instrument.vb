@@ -104,7 +104,7 @@ Module Instrument
             Dim ch = If(head Like ":ACQ#:*", CInt(Val(head.Substring(4, 1))), 0)
             If Not q Then
                 ' Long memory is asked for without "?".
-                If ch > 0 And head.EndsWith(":LMEM") And fam = "1ka" Then Send(LongBlock(ch))
+                If ch > 0 And head.EndsWith(":LMEM") And fam = "1ka" Then SendPaced(LongBlock(ch))
                 If head = ":SING" Then singleAt = Now
                 If head = ":RUN" Then singleAt = Date.MinValue
                 If head Like ":PANEL:*:KEY" Then Panel(head.Substring(7, head.Length - 11), CInt(Val(arg)))
@@ -147,6 +147,18 @@ Module Instrument
         If b Is Nothing Then Return
         outp.Write(b, 0, b.Length)
         outp.Flush()
+    End Sub
+
+    ''' <summary>
+    ''' Sends a long block in parts of 1 MB with 20 ms between them, as a transfer that takes time: the
+    ''' reader sees it arrive in steps, and each pause is well within its 100 ms poll.
+    ''' </summary>
+    Sub SendPaced(ByVal b() As Byte)
+        For i = 0 To b.Length - 1 Step 1048576
+            outp.Write(b, i, Math.Min(1048576, b.Length - i))
+            outp.Flush()
+            Threading.Thread.Sleep(20)
+        Next
     End Sub
 
     Sub Reply(ByVal s As String)
