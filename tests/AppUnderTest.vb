@@ -91,4 +91,20 @@ Public Class AppUnderTest
             End Sub
         timer.Start()
     End Sub
+
+    ' ---- Added for the long-memory tab (issue 9) ----
+
+    ''' <summary>
+    ''' Answers the next file dialog, the main window's field of that name, as a user does: types the
+    ''' path into Mono's file name box and presses Open or Save; then answers the next window with
+    ''' thenAnswer, if given.
+    ''' </summary>
+    Public Sub AnswerFile(ByVal dialog As String, ByVal path As String, Optional ByVal thenAnswer As Action(Of Form) = Nothing)
+        Dim d = Item(dialog)
+        Answer(Sub(f)
+                   GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(d).Text = path
+                   CType(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(d), Button).PerformClick()
+                   If thenAnswer IsNot Nothing Then Answer(thenAnswer)
+               End Sub)
+    End Sub
 End Class
