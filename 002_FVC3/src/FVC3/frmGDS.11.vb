@@ -178,7 +178,7 @@ Partial Public Class frmGDS
     ''' the print. Reading is restarted afterwards on both paths, whether or not it was running
     ''' before.
     ''' </summary>
-    Private Sub pbPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbPrint.Click
+    Private Sub pbPrint_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbPrint.Click, miPrint.Click
         Try
             bRead = False
             bWorking = False

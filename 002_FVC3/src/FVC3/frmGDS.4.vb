@@ -593,6 +593,7 @@ Partial Public Class frmGDS
                     Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
         Me.pictureDSO.BackColor = System.Drawing.Color.Transparent
         Me.pictureDSO.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.pictureDSO.ContextMenu = Me.cmDSO
         Me.pictureDSO.Location = New System.Drawing.Point(360, 9)
         Me.pictureDSO.Name = "pictureDSO"
         Me.pictureDSO.Size = New System.Drawing.Size(480, 463)
