@@ -91,4 +91,38 @@ Public Class AppUnderTest
             End Sub
         timer.Start()
     End Sub
+
+    ' ---- Added for the Connect and Image tab tests ----
+
+    ''' <summary>Raises an event of a control (DoubleClick, MouseClick, MouseWheel...) as the user's action does.</summary>
+    Public Sub Raise(ByVal name As String, ByVal eventName As String, ByVal args As EventArgs)
+        Dim c = Item(name)
+        c.GetType().GetMethod("On" & eventName, Any).Invoke(c, {args})
+    End Sub
+
+    ''' <summary>Answers the next file dialog as a user does: types the file name and presses its OK button.</summary>
+    Public Sub AnswerFile(ByVal fileName As String)
+        Answer(Sub(f)
+                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub)
+    End Sub
+
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XSetInputFocus(ByVal d As IntPtr, ByVal w As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XCloseDisplay(ByVal d As IntPtr) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Gives the main window the input focus, as the user's click on it does. The virtual display has
+    ''' no window manager to do so, and Mono's Form.ActiveForm then stays Nothing.
+    ''' </summary>
+    Public Sub Activate()
+        Dim d = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(d, Form.Handle, 2, IntPtr.Zero)
+        XCloseDisplay(d)
+        WaitFor(Function() Form.ActiveForm Is Form, 5)
+    End Sub
 End Class
