@@ -92,6 +92,7 @@ Public Class AppUnderTest
         timer.Start()
     End Sub
 
+<<<<<<< HEAD
     ' ---- Added for the Command tab tests ----
 
     ''' <summary>Raises an event of a control through its On... method, e.g. Raise("treeCmd", "OnDoubleClick", EventArgs.Empty).</summary>
@@ -112,10 +113,25 @@ Public Class AppUnderTest
         Answer(Sub(f)
                    f.Controls.Cast(Of Control).First(Function(c) TypeOf c Is TextBox OrElse
                        (c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)).Text = text
+=======
+    ' ---- Added for the Connect and Image tab tests ----
+
+    ''' <summary>Raises an event of a control (DoubleClick, MouseClick, MouseWheel...) as the user's action does.</summary>
+    Public Sub Raise(ByVal name As String, ByVal eventName As String, ByVal args As EventArgs)
+        Dim c = Item(name)
+        c.GetType().GetMethod("On" & eventName, Any).Invoke(c, {args})
+    End Sub
+
+    ''' <summary>Answers the next file dialog as a user does: types the file name and presses its OK button.</summary>
+    Public Sub AnswerFile(ByVal fileName As String)
+        Answer(Sub(f)
+                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
+>>>>>>> issue6
                    CType(f.AcceptButton, Button).PerformClick()
                End Sub)
     End Sub
 
+<<<<<<< HEAD
     ' ---- Added for the long-memory tab (issue 9) ----
 
     ''' <summary>
@@ -130,5 +146,23 @@ Public Class AppUnderTest
                    CType(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(d), Button).PerformClick()
                    If thenAnswer IsNot Nothing Then Answer(thenAnswer)
                End Sub)
+=======
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XSetInputFocus(ByVal d As IntPtr, ByVal w As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
+    End Function
+    <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XCloseDisplay(ByVal d As IntPtr) As Integer
+    End Function
+
+    ''' <summary>
+    ''' Gives the main window the input focus, as the user's click on it does. The virtual display has
+    ''' no window manager to do so, and Mono's Form.ActiveForm then stays Nothing.
+    ''' </summary>
+    Public Sub Activate()
+        Dim d = XOpenDisplay(IntPtr.Zero)
+        XSetInputFocus(d, Form.Handle, 2, IntPtr.Zero)
+        XCloseDisplay(d)
+        WaitFor(Function() Form.ActiveForm Is Form, 5)
+>>>>>>> issue6
     End Sub
 End Class
