@@ -92,14 +92,13 @@ Public Class AppUnderTest
         timer.Start()
     End Sub
 
-<<<<<<< HEAD
-    ' ---- Added for the Command tab tests ----
+    ' ---- Helpers for the tab tests ----
 
-    ''' <summary>Raises an event of a control through its On... method, e.g. Raise("treeCmd", "OnDoubleClick", EventArgs.Empty).</summary>
-    Public Sub Raise(ByVal name As String, ByVal onEvent As String, ByVal e As EventArgs)
+    ''' <summary>Raises an event of a control (DoubleClick, MouseClick, MouseWheel...) as the user's action does.</summary>
+    Public Sub Raise(ByVal name As String, ByVal eventName As String, ByVal args As EventArgs)
         Dim c = Item(name)
         Try
-            c.GetType().GetMethod(onEvent, Any).Invoke(c, {e})
+            c.GetType().GetMethod("On" & eventName, Any).Invoke(c, {args})
         Catch ex As TargetInvocationException
             Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(ex.InnerException).Throw()
         End Try
@@ -107,46 +106,18 @@ Public Class AppUnderTest
 
     ''' <summary>
     ''' Answers the next modal window by typing text into its text box (an input box) or editable
-    ''' combo box (a file dialog's file name) and pressing its accept button.
+    ''' combo box (a file dialog's file name) and pressing its accept button; then answers the
+    ''' window after it with thenAnswer, if given.
     ''' </summary>
-    Public Sub AnswerText(ByVal text As String)
+    Public Sub AnswerText(ByVal text As String, Optional ByVal thenAnswer As Action(Of Form) = Nothing)
         Answer(Sub(f)
                    f.Controls.Cast(Of Control).First(Function(c) TypeOf c Is TextBox OrElse
                        (c.GetType() Is GetType(ComboBox) AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown)).Text = text
-=======
-    ' ---- Added for the Connect and Image tab tests ----
-
-    ''' <summary>Raises an event of a control (DoubleClick, MouseClick, MouseWheel...) as the user's action does.</summary>
-    Public Sub Raise(ByVal name As String, ByVal eventName As String, ByVal args As EventArgs)
-        Dim c = Item(name)
-        c.GetType().GetMethod("On" & eventName, Any).Invoke(c, {args})
-    End Sub
-
-    ''' <summary>Answers the next file dialog as a user does: types the file name and presses its OK button.</summary>
-    Public Sub AnswerFile(ByVal fileName As String)
-        Answer(Sub(f)
-                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = fileName
->>>>>>> issue6
+                   If thenAnswer IsNot Nothing Then Answer(thenAnswer)
                    CType(f.AcceptButton, Button).PerformClick()
                End Sub)
     End Sub
 
-<<<<<<< HEAD
-    ' ---- Added for the long-memory tab (issue 9) ----
-
-    ''' <summary>
-    ''' Answers the next file dialog, the main window's field of that name, as a user does: types the
-    ''' path into Mono's file name box and presses Open or Save; then answers the next window with
-    ''' thenAnswer, if given.
-    ''' </summary>
-    Public Sub AnswerFile(ByVal dialog As String, ByVal path As String, Optional ByVal thenAnswer As Action(Of Form) = Nothing)
-        Dim d = Item(dialog)
-        Answer(Sub(f)
-                   GetType(FileDialog).GetField("fileNameComboBox", Any).GetValue(d).Text = path
-                   CType(GetType(FileDialog).GetField("openSaveButton", Any).GetValue(d), Button).PerformClick()
-                   If thenAnswer IsNot Nothing Then Answer(thenAnswer)
-               End Sub)
-=======
     <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XOpenDisplay(ByVal name As IntPtr) As IntPtr
     End Function
     <Runtime.InteropServices.DllImport("libX11")> Private Shared Function XSetInputFocus(ByVal d As IntPtr, ByVal w As IntPtr, ByVal revertTo As Integer, ByVal time As IntPtr) As Integer
@@ -163,6 +134,5 @@ Public Class AppUnderTest
         XSetInputFocus(d, Form.Handle, 2, IntPtr.Zero)
         XCloseDisplay(d)
         WaitFor(Function() Form.ActiveForm Is Form, 5)
->>>>>>> issue6
     End Sub
 End Class

@@ -91,9 +91,9 @@ Public Class CommandTabTests
             Sub(app)
                 Put(app, "MOD")
                 Choose(app, "Timebase")
-                app.Raise("treeCmd", "OnDoubleClick", EventArgs.Empty)
+                app.Raise("treeCmd", "DoubleClick", EventArgs.Empty)
                 Choose(app, "DELAY")
-                app.Raise("treeCmd", "OnDoubleClick", EventArgs.Empty)
+                app.Raise("treeCmd", "DoubleClick", EventArgs.Empty)
                 Assert.Equal({":ACQ:MOD||Query|Acquisition mode", ":TIM:SCAL||Query|Horizontal scale in s/div", ":TIM:DEL||Query|Horizontal delay in s",
                               ":TIM:SWE||Query|Horizontal mode", "#DLY|1000|Set|Wait, value in ms"}, Rows(app))
             End Sub)
@@ -131,7 +131,7 @@ Public Class CommandTabTests
                 Assert.Equal({":ACQ:MOD", "Acquisition mode"}, {Text(app, "lblCmd"), Text(app, "lblCmdDes")})
                 Choose(app, "AVER")
                 app.AnswerText("1")
-                app.Raise("lsvCmd", "OnDoubleClick", EventArgs.Empty)
+                app.Raise("lsvCmd", "DoubleClick", EventArgs.Empty)
                 Assert.Equal({":ACQ:MOD", "Acquisition mode"}, {Text(app, "lblCmd"), Text(app, "lblCmdDes")})
                 Assert.Equal(":ACQ:MOD|1|Set|Acquisition mode", Rows(app)(0))
             End Sub)
@@ -144,7 +144,7 @@ Public Class CommandTabTests
                 Put(app, "MOD", "DELAY", "MOD")
                 Pick(app, 0)
                 app.AnswerText("2")
-                app.Raise("lsvCmd", "OnDoubleClick", EventArgs.Empty)
+                app.Raise("lsvCmd", "DoubleClick", EventArgs.Empty)
                 Dim watch = Diagnostics.Stopwatch.StartNew()
                 app.Click("pbRunCmd")
                 Assert.InRange(watch.ElapsedMilliseconds, 1000, 10000)
@@ -163,7 +163,7 @@ Public Class CommandTabTests
                 app.WaitFor(Function() reply.Text = "Sample")
                 reply.Text = ""
                 app.WaitFor(Function() reply.Text = "Sample")
-                app.Raise("lblCmdTip", "OnDoubleClick", EventArgs.Empty)
+                app.Raise("lblCmdTip", "DoubleClick", EventArgs.Empty)
                 app.WaitFor(Function() Not CType(app.Item("ReadThread"), Threading.Thread).IsAlive)
             End Sub)
     End Sub
@@ -194,7 +194,7 @@ Public Class CommandTabTests
                 Dim label = CType(app.Item("lblGW"), LinkLabel)
                 File.WriteAllText(label.Text, "#!/bin/sh" & vbLf & "touch opened" & vbLf)
                 Diagnostics.Process.Start("chmod", "+x " & label.Text).WaitForExit()
-                app.Raise("lblGW", "OnLinkClicked", New LinkLabelLinkClickedEventArgs(label.Links(0)))
+                app.Raise("lblGW", "LinkClicked", New LinkLabelLinkClickedEventArgs(label.Links(0)))
                 app.WaitFor(Function() File.Exists("opened"))
             End Sub)
     End Sub

@@ -117,7 +117,7 @@ Public Class ImageTabTests
                 Dim formats = {ImageFormat.Gif, ImageFormat.Jpeg, ImageFormat.Bmp, ImageFormat.Tiff, ImageFormat.Png}
                 For i = 0 To 4
                     Dim file = NewFile({"gif", "jpg", "bmp", "tif", "png"}(i))
-                    app.AnswerFile(file)
+                    app.AnswerText(file)
                     app.Click("pbSave")
                     Using img = Image.FromFile(file)
                         Assert.Equal(formats(i).Guid, img.RawFormat.Guid)
@@ -168,7 +168,7 @@ Public Class ImageTabTests
                 Assert.Equal(CType(app.Item("pictureDSO"), PictureBox).Width, CInt(capturer.CaptureRectWidth))
                 app.WaitFor(Function() CType(capturer.GetType().GetField("m_Frames", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(capturer), IList).Count > 0)
                 Dim file = NewFile("wmv")
-                app.AnswerFile(file)
+                app.AnswerText(file)
                 app.Click("pbRecStop")
                 Assert.Equal(&H89, System.IO.File.ReadAllBytes(file)(0))
                 Dim msgs = Texts(app, "listMsg")
@@ -182,7 +182,7 @@ Public Class ImageTabTests
         OnImageTab("2k",
             Sub(app)
                 Dim file = NewFile("txt")
-                app.AnswerFile(file)
+                app.AnswerText(file)
                 app.Click("pbSaveAsTxt")
                 Dim nul = New String(ControlChars.NullChar, 3)
                 Assert.StartsWith("CH1" & nul & "Freq:1.00kHz" & nul & "Period:1.00mSec", System.IO.File.ReadAllText(file))

@@ -120,7 +120,7 @@ Public Class LongMemoryTabTests
             Sub(app)
                 ToLongMemoryTab(app)
                 Dim source = Load(app, 1)
-                app.AnswerFile("dlgSave", Path.GetFullPath("saved.csv"), Sub(f) CType(f.Controls("pbOK"), Button).PerformClick())
+                app.AnswerText(Path.GetFullPath("saved.csv"), Sub(f) CType(f.Controls("pbOK"), Button).PerformClick())
                 app.Click("pbSave")
                 Dim trace = CType(Traces(app)(1), FVC3.CTrace)
                 Dim lines = File.ReadAllLines("saved1.csv")
@@ -173,7 +173,7 @@ Public Class LongMemoryTabTests
         Dim head = {"Memory Length," & n, "Source,CH" & ch, "Vertical Scale,5.000E-01", "Vertical Position,0.000E+00",
             "Horizontal Position,0.000E+00", "Sampling Period,1.000E-06", "Mode,Fast", "Waveform Data"}
         File.WriteAllText(csv, String.Join("," & vbCrLf, head.Concat(Enumerable.Range(0, n).Select(Function(k) CStr(k Mod 100 - 50)))) & "," & vbCrLf)
-        app.AnswerFile("dlgOpen", csv)
+        app.AnswerText(csv)
         app.Click("pbLMLoad")
         Return csv
     End Function
