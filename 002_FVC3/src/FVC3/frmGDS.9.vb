@@ -280,8 +280,9 @@ Partial Public Class frmGDS
             cmCH.MenuItems.Clear()
             trackPlot.BackColor = System.Drawing.Color.White
             ' Traces longer than 25000 samples, the size of MovePlot2's buffer, get time labels
-            ' and keep pbRoomIn and cbPosition disabled. Example: a sampling period of 0.000001
-            ' and a memory length of 100000 give -0.05s and 0.05s.
+            ' and keep pbRoomIn and cbPosition disabled; they open in the trace window instead.
+            ' Example: a sampling period of 0.000001 and a memory length of 100000 give -0.05s
+            ' and 0.05s.
             If g_TraceCollection.Item(g_iSelectPlot + 1).SourceDataLen > 25000 Then
                 dSourceTime = g_TraceCollection.Item(g_iSelectPlot + 1).ReadStatusInfo("Sampling Period")
                 dTime = CDbl(g_TraceCollection.Item(g_iSelectPlot + 1).ReadStatusInfo("Memory Length")) / 2
@@ -290,6 +291,7 @@ Partial Public Class frmGDS
                 lblRight.Text = dTime.ToString + "s"
                 pbRoomIn.Enabled = False
                 cbPosition.Enabled = False
+                pbTraceForm.Visible = True
             Else
                 cbPosition.Enabled = True
                 pbRoomIn.Enabled = True
