@@ -118,7 +118,8 @@ Public Class CTrace
         Dim str As String
         Dim arr As String()
 
-        Dim strWave As String = sRead.Substring(indexWaveBegin + 15, sRead.Length - indexWaveBegin - 15)
+        ' "Waveform Data," ends its line with CR LF, so the LF left over is skipped.
+        Dim strWave As String = sRead.Substring(indexWaveBegin + 15, sRead.Length - indexWaveBegin - 15).TrimStart(ChrW(10))
 
         Dim sr As StringReader = New StringReader(strWave)
         indexData = 0
