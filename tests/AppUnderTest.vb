@@ -91,4 +91,54 @@ Public Class AppUnderTest
             End Sub
         timer.Start()
     End Sub
+
+    ' ---- Added for the Data tab tests (issue 7) ----
+
+    ''' <summary>
+    ''' Answers the next file dialog: types the path as its file name and confirms; then answers the
+    ''' window that opens next, if any, with andThen.
+    ''' </summary>
+    Public Sub AnswerFile(ByVal path As String, Optional ByVal andThen As Action(Of Form) = Nothing)
+        Answer(Sub(f)
+                   If andThen IsNot Nothing Then Answer(andThen)
+                   f.Controls.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
+                   CType(f.AcceptButton, Button).PerformClick()
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next modal window on whatever thread shows it (e.g. a message box of a worker
+    ''' thread while the window's thread waits for that thread), running the action on its thread.
+    ''' </summary>
+    Public Sub AnswerAnyThread(ByVal action As Action(Of Form))
+        Dim poll As Threading.Timer = Nothing
+        poll = New Threading.Timer(
+            Sub(o)
+                Try
+                    For Each f In Application.OpenForms.Cast(Of Form).ToArray()
+                        If f IsNot Form AndAlso f.Modal AndAlso f.Visible Then
+                            poll.Dispose()
+                            f.BeginInvoke(New MethodInvoker(Sub() action(f)))
+                            Exit For
+                        End If
+                    Next
+                Catch ex As InvalidOperationException
+                End Try
+            End Sub, Nothing, 200, 200)
+    End Sub
+
+    ''' <summary>Runs open, which shows the context menu, and clicks item index of that menu.</summary>
+    Public Sub ChooseInMenu(ByVal menu As ContextMenu, ByVal index As Integer, ByVal open As Action)
+        Form.BeginInvoke(New MethodInvoker(
+            Sub()
+                menu.MenuItems(index).PerformClick()
+                CType(GetType(Menu).GetField("Wnd", Any).GetValue(menu), Control).Hide()
+            End Sub))
+        open()
+    End Sub
+
+    ''' <summary>Raises a mouse event ("MouseDown", "MouseMove", "MouseUp") on a control.</summary>
+    Public Shared Sub Mouse(ByVal c As Control, ByVal ev As String, ByVal button As MouseButtons, ByVal x As Integer, ByVal y As Integer)
+        c.GetType().GetMethod("On" & ev, Any).Invoke(c, {New MouseEventArgs(button, 1, x, y, 0)})
+    End Sub
 End Class
