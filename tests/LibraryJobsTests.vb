@@ -82,9 +82,9 @@ Public Class LibraryJobsTests
             dso.DSOInfo(dso.ScanDSO(3))
             Dim data(25000) As Double
             Assert.Equal(4000, dso.ReadData("1", data))
-            ' CH1 is a 1 V sine at 0.5 V/div and 0.5 V offset: 25 counts a division, 25 up.
-            Assert.InRange(data.Take(4000).Max(), 70, 76)
-            Assert.InRange(data.Take(4000).Min(), -26, -24)
+            ' CH1 is a 1 V sine at 0.5 V/div: 25 counts a division; its 0.5 V offset is the position.
+            Assert.InRange(data.Take(4000).Max(), 48, 50)
+            Assert.InRange(data.Take(4000).Min(), -50, -48)
             Assert.Equal(25, dso.ReadCHPos("1"))
             If family = "1k" Then
                 Assert.Equal(CSng(0.0005), dso.ReadResolution())
@@ -108,7 +108,7 @@ Public Class LibraryJobsTests
             Dim data(2000000) As Double
             Assert.Equal(1000000, dso.ReadLongData("1", data))
             Assert.Equal(100, progress.Last())
-            Assert.InRange(data.Take(1000000).Max(), 70, 76)
+            Assert.InRange(data.Take(1000000).Max(), 48, 50)
         End Using
     End Sub
 

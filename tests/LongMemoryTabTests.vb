@@ -26,10 +26,10 @@ Public Class LongMemoryTabTests
                 Assert.Contains(seen, Function(v) v > 0 And v < 100)
                 Assert.Equal(100, bar.Value)
                 Dim wave = Graph(app)
-                ' CH1: 1 V sine over 0.5 V offset; CH2: 0.5 V square over -1 V offset.
+                ' CH1: 1 V sine; CH2: 0.5 V square.
                 Assert.Equal(1000000, wave.Plots(0).GetYData().Length)
-                Assert.InRange(wave.Plots(0).GetYData().Max(), 1.4, 1.5)
-                Assert.InRange(wave.Plots(1).GetYData().Min(), -1.5, -1.4)
+                Assert.InRange(wave.Plots(0).GetYData().Max(), 0.95, 1)
+                Assert.InRange(wave.Plots(1).GetYData().Min(), -0.5, -0.45)
                 Assert.True(wave.Plots(1).Visible)
                 Assert.Equal(2, Traces(app).Count)
                 Assert.True(Enabled(app, "pbSave") And Enabled(app, "pbDelete") And Enabled(app, "pbRead"))

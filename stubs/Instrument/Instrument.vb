@@ -150,14 +150,15 @@ Module Instrument
     End Sub
 
     ''' <summary>
-    ''' Sends a long block in parts of 1 MB with 20 ms between them, as a transfer that takes time: the
-    ''' reader sees it arrive in steps, and each pause is well within its 100 ms poll.
+    ''' Sends a long block in parts of 512 KB with 60 ms between them, as a transfer that takes time: the
+    ''' reader sees it arrive in steps, and each pause is longer than the bytes still in the pipe take
+    ''' to drain, and well within the reader's 100 ms poll.
     ''' </summary>
     Sub SendPaced(ByVal b() As Byte)
-        For i = 0 To b.Length - 1 Step 1048576
-            outp.Write(b, i, Math.Min(1048576, b.Length - i))
+        For i = 0 To b.Length - 1 Step 524288
+            outp.Write(b, i, Math.Min(524288, b.Length - i))
             outp.Flush()
-            Threading.Thread.Sleep(20)
+            Threading.Thread.Sleep(60)
         Next
     End Sub
 
@@ -186,14 +187,16 @@ Module Instrument
 
     ''' <summary>
     ''' n samples of channel ch (1-based) from time t0, dt apart, in screen counts (25 a division,
-    ''' clipped to +-100), offset included. A channel that is off gives zeros.
+    ''' clipped to the screen's +-100). On screen the offset is included; in the data blocks samples
+    ''' count from the channel's ground, and the reader adds the position. A channel that is off
+    ''' gives zeros.
     ''' </summary>
-    Function Trace(ByVal ch As Integer, ByVal n As Integer, ByVal t0 As Double, ByVal dt As Double) As Short()
+    Function Trace(ByVal ch As Integer, ByVal n As Integer, ByVal t0 As Double, ByVal dt As Double, Optional ByVal onScreen As Boolean = False) As Short()
         Dim s(n - 1) As Short
         If st(":CHAN" & ch & ":DISP") <> "1" Then Return s
         Dim offs = Num(":CHAN" & ch & ":OFFS"), scal = Num(":CHAN" & ch & ":SCAL")
         For k = 0 To n - 1
-            s(k) = CShort(Math.Max(-100, Math.Min(100, (Wave(ch - 1, t0 + k * dt) + offs) / scal * 25)))
+            s(k) = CShort(Math.Max(-100, Math.Min(100, (Wave(ch - 1, t0 + k * dt) + offs) / scal * 25)) - If(onScreen, 0, offs / scal * 25))
         Next
         Return s
     End Function
@@ -287,7 +290,7 @@ Module Instrument
                     s(y, x) = ChColor(c - 1)
                 Next
             Next
-            Dim t = Trace(c, 251, Num(":TIM:DEL") - 5 * ts, ts / 25)
+            Dim t = Trace(c, 251, Num(":TIM:DEL") - 5 * ts, ts / 25, True)
             For gx = 0 To 250
                 Dim y0 = 110 - t(Math.Max(0, gx - 1)), y1 = 110 - t(gx)
                 For y = Math.Min(y0, y1) To Math.Max(y0, y1)
