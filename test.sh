@@ -6,7 +6,7 @@ dotnet build FVC.slnx -nologo -v q
 sh stubs/scope.sh config tests/bin
 export MONO_CONFIG=$PWD/tests/bin/mono.config MONO_REGISTRY_PATH=$PWD/tests/bin/registry
 # The runner runs from the tests' folder, so the app's start path is the folder that holds its files.
-cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* tests/bin/Debug/net48/
+cp "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/* tests/bin/Debug/net48/
 runner=tests/bin/Debug/net48/xunit.console.exe
 run=()
 [ -n "${DISPLAY:-}" ] || run=(xvfb-run -a -s "-screen 0 1280x1024x24")
