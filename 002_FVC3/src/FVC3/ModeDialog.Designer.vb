@@ -20,7 +20,6 @@ Partial Class ModeDialog
         Me.rbFast = New System.Windows.Forms.RadioButton()
         Me.rbDetail = New System.Windows.Forms.RadioButton()
         Me.pbOK = New System.Windows.Forms.Button()
-        Me.pbCancel = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'rbFast
@@ -50,24 +49,13 @@ Partial Class ModeDialog
         Me.pbOK.TabIndex = 2
         Me.pbOK.Text = "OK"
         '
-        'pbCancel
-        '
-        Me.pbCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.pbCancel.Location = New System.Drawing.Point(152, 76)
-        Me.pbCancel.Name = "pbCancel"
-        Me.pbCancel.Size = New System.Drawing.Size(80, 28)
-        Me.pbCancel.TabIndex = 3
-        Me.pbCancel.Text = "Cancel"
-        '
         'ModeDialog
         '
         Me.AcceptButton = Me.pbOK
-        Me.CancelButton = Me.pbCancel
         Me.ClientSize = New System.Drawing.Size(296, 116)
         Me.Controls.Add(Me.rbFast)
         Me.Controls.Add(Me.rbDetail)
         Me.Controls.Add(Me.pbOK)
-        Me.Controls.Add(Me.pbCancel)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -80,6 +68,5 @@ Partial Class ModeDialog
     Friend WithEvents rbFast As System.Windows.Forms.RadioButton
     Friend WithEvents rbDetail As System.Windows.Forms.RadioButton
     Friend WithEvents pbOK As System.Windows.Forms.Button
-    Friend WithEvents pbCancel As System.Windows.Forms.Button
 End Class
 End Namespace

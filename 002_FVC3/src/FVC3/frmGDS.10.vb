@@ -579,12 +579,14 @@ Repeat:
         If g_iSelectItem > 0 Then
             Dim lvOne As New ListViewItem
             ' The clone is inserted and the original removed, because a ListViewItem can belong to
-            ' only one list position. g_iSelectItem follows the moved row, so repeated clicks keep
-            ' moving the same row.
-            lvOne = lsvCmd.Items(g_iSelectItem).Clone()
-            lsvCmd.Items.RemoveAt(g_iSelectItem)
-            lsvCmd.Items.Insert(g_iSelectItem - 1, lvOne)
-            g_iSelectItem = g_iSelectItem - 1
+            ' only one list position. RemoveAt raises lsvCmd_SelectedIndexChanged, which may change
+            ' g_iSelectItem, so the row is kept in i; g_iSelectItem then follows the moved row, so
+            ' repeated clicks keep moving the same row.
+            Dim i As Integer = g_iSelectItem
+            lvOne = lsvCmd.Items(i).Clone()
+            lsvCmd.Items.RemoveAt(i)
+            lsvCmd.Items.Insert(i - 1, lvOne)
+            g_iSelectItem = i - 1
             lvOne = Nothing
         End If
     End Sub
@@ -593,19 +595,22 @@ Repeat:
         ' The last row, at g_iCmdCnt - 1, cannot move down.
         If g_iSelectItem < g_iCmdCnt - 1 Then
             Dim lvOne As New ListViewItem
-            lvOne = lsvCmd.Items(g_iSelectItem).Clone()
-            lsvCmd.Items.RemoveAt(g_iSelectItem)
-            lsvCmd.Items.Insert(g_iSelectItem + 1, lvOne)
-            g_iSelectItem = g_iSelectItem + 1
+            Dim i As Integer = g_iSelectItem
+            lvOne = lsvCmd.Items(i).Clone()
+            lsvCmd.Items.RemoveAt(i)
+            lsvCmd.Items.Insert(i + 1, lvOne)
+            g_iSelectItem = i + 1
             lvOne = Nothing
         End If
     End Sub
 
 
     ''' <summary>
-    ''' Remove, Up and Down are enabled only while the list has focus.
+    ''' Remove, Up and Down are enabled only while the list, or one of them, has focus: focus that
+    ''' moves from the list to one of them keeps them enabled, so that button's click lands.
     ''' </summary>
     Private Sub lsvCmd_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles lsvCmd.LostFocus
+        If ActiveControl Is pbRemove Or ActiveControl Is pbUp Or ActiveControl Is pbDown Then Exit Sub
         pbRemove.Enabled = False
         pbUp.Enabled = False
         pbDown.Enabled = False

@@ -403,6 +403,7 @@ Partial Public Class frmGDS
             End If
 
             dlgSave.Filter = "TXT (*.txt)|*.txt"
+            dlgSave.FileName = ""
             dlgSave.ShowDialog()
             Dim sFile As String = dlgSave.FileName
             ' A cancelled dialog leaves FileName empty and returns here, before the scope is

@@ -505,7 +505,8 @@ Partial Class frmGDS
                 listDSO.SelectedIndex = 0
             ElseIf iPortCnt = 0 Then
                 ' With no instrument found, the "DSO Not Connect" text from FWUI.xml becomes a
-                ' list row, and g_iSelectDSO keeps its previous value.
+                ' list row, and g_iSelectDSO is 0 as at start, so that row selects nothing.
+                g_iSelectDSO = 0
                 listDSO.Items.Add(g_strMsg(0))
             End If
         End Try

@@ -267,6 +267,7 @@ Partial Public Class frmGDS
 
                         g_TraceCollection(i).Left = g_dXPlotPos
                         g_TraceCollection(i).Right = g_dXPlotPos + g_dPlotLen
+                        UpdateTimeBase(i - 1, icount)
                     End If
                 Next i
             Else

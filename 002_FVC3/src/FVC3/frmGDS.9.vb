@@ -12,7 +12,7 @@ Partial Public Class frmGDS
     Inherits System.Windows.Forms.Form
 
     ''' <summary>
-    ''' Plots samples iPos..iPos + iLen of g_dData, each offset by the trace's Pos, and records the
+    ''' Plots samples iPos..iPos + iLen of the trace's own data, each offset by the trace's Pos, and records the
     ''' window on the trace. It acts only while g_bRoom is set and the current labels lie within the
     ''' trace length. The buffers hold 25001 points, so iLen must not exceed 25000.
     ''' </summary>
@@ -25,7 +25,7 @@ Partial Public Class frmGDS
                 dArray = g_TraceCollection.Item(index + 1).GetData(CTrace.TraceMode.g_General)
                 ' Inclusive, so iLen + 1 points are filled.
                 For i = 0 To iLen
-                    d(i) = g_dData(i + iPos) + g_TraceCollection.Item(index + 1).Pos
+                    d(i) = dArray(i + iPos) + g_TraceCollection.Item(index + 1).Pos
                 Next
                 ' When the window reaches DataLen, the last point copies the one before it, so the
                 ' plot ends on the trace's final sample.

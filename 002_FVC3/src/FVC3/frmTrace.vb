@@ -94,7 +94,7 @@ Public Class frmTrace
     End Sub
 
     Private Sub pbClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbClose.Click
-        Hide()
+        Close()
     End Sub
 
     Public Sub New()
