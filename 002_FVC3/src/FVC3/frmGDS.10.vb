@@ -311,7 +311,8 @@ Repeat:
     End Sub
 
     ''' <summary>
-    ''' Same row handling as SendCmd, but a single pass on the calling thread, without the :AUT wait.
+    ''' Same row handling as SendCmd, but a single pass on the calling thread, without the #DLY and
+    ''' :AUT waits on Set rows.
     ''' </summary>
     Private Sub pbRunCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbRunCmd.Click
         Dim i As Integer
@@ -345,12 +346,7 @@ Repeat:
                     g_DSO.SendCmd(strCMD, False, Nothing)
                 ElseIf lsvCmd.Items(i).SubItems(2).Text = "Set" Then
                     strCMD = lsvCmd.Items(i).SubItems(0).Text & " " & lsvCmd.Items(i).SubItems(1).Text
-                    ' A Set row for #DLY is never sent: its value is the pause in milliseconds.
-                    If lsvCmd.Items(i).SubItems(0).Text = "#DLY" Then
-                        System.Threading.Thread.Sleep(CInt(lsvCmd.Items(i).SubItems(1).Text))
-                    Else
-                        g_DSO.SendCmd(strCMD, False, Nothing)
-                    End If
+                    g_DSO.SendCmd(strCMD, False, Nothing)
                 ElseIf lsvCmd.Items(i).SubItems(2).Text = "System" Then
                     strCMD = lsvCmd.Items(i).SubItems(0).Text
                     If strCMD = "#DLY" Then
@@ -526,8 +522,8 @@ Repeat:
     End Sub
 
     Private Sub lblGW_LinkClicked(ByVal sender As System.Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles lblGW.LinkClicked
-        ' The link text is handed to the shell, which opens it with its default handler.
-        System.Diagnostics.Process.Start(lblGW.Text)
+        ' LinkData is handed to the shell, which opens it with its default handler.
+        System.Diagnostics.Process.Start(e.Link.LinkData.ToString())
         lblGW.LinkVisited = True
     End Sub
 
