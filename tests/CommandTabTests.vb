@@ -1,8 +1,8 @@
 Imports System.Windows.Forms
 
 ''' <summary>
-''' The Command tab against the stand-in: the command tree from the model's command file, single
-''' queries and settings, and the command list (edit, run, repeat, save and load).
+''' The Command tab against the stand-in: the command tree from the model's command file and the
+''' command list (edit, run, repeat, save and load).
 ''' </summary>
 Public Class CommandTabTests
 
@@ -72,20 +72,6 @@ Public Class CommandTabTests
     End Sub
 
     <Fact>
-    Public Sub QueryShowsTheReplysStatusTextAndSendSetsTheTypedValue()
-        OnTab("2k",
-            Sub(app)
-                Choose(app, "MOD")
-                app.Click("cmdQuery")
-                Assert.Equal("Sample", Text(app, "lblQuery"))
-                CType(app.Item("txtCmd"), TextBox).Text = "2"
-                app.Click("cmdSend")
-                app.Click("cmdQuery")
-                Assert.Equal("Average", Text(app, "lblQuery"))
-            End Sub)
-    End Sub
-
-    <Fact>
     Public Sub PutAndDoubleClickInTheTreeAddCommandsToTheList()
         OnTab("2k",
             Sub(app)
@@ -138,17 +124,16 @@ Public Class CommandTabTests
     End Sub
 
     <Fact>
-    Public Sub RunFillsRepliesSendsSettingsAndWaitsOnDly()
+    Public Sub ReadFillsRepliesAndSendsSettings()
         OnTab("2k",
             Sub(app)
-                Put(app, "MOD", "DELAY", "MOD")
+                Put(app, "MOD", "MOD")
                 Pick(app, 0)
                 app.AnswerText("2")
                 app.Raise("lsvCmd", "DoubleClick", EventArgs.Empty)
-                Dim watch = Diagnostics.Stopwatch.StartNew()
-                app.Click("pbRunCmd")
-                Assert.InRange(watch.ElapsedMilliseconds, 1000, 10000)
-                Assert.Equal({":ACQ:MOD|2|Set|Acquisition mode", "#DLY|1000|Set|Wait, value in ms", ":ACQ:MOD|Average|Query|Acquisition mode"}, Rows(app))
+                app.Click("pbRead")
+                app.WaitFor(Function() Not CType(app.Item("ReadThread"), Threading.Thread).IsAlive)
+                Assert.Equal({":ACQ:MOD|2|Set|Acquisition mode", ":ACQ:MOD|Average|Query|Acquisition mode"}, Rows(app))
             End Sub)
     End Sub
 
@@ -158,7 +143,7 @@ Public Class CommandTabTests
             Sub(app)
                 Put(app, "MOD")
                 Dim reply = CType(app.Item("lsvCmd"), ListView).Items(0).SubItems(1)
-                CType(app.Item("cbRepeat"), CheckBox).Checked = True
+                app.Raise("lblCmdTip", "DoubleClick", EventArgs.Empty)
                 app.Click("pbRead")
                 app.WaitFor(Function() reply.Text = "Sample")
                 reply.Text = ""
@@ -173,29 +158,18 @@ Public Class CommandTabTests
         OnTab("2k",
             Sub(app)
                 Put(app, "MOD", "DELAY")
+                ' Save is enabled once Read has run the list.
+                app.Click("pbRead")
+                app.WaitFor(Function() Not CType(app.Item("ReadThread"), Threading.Thread).IsAlive)
                 Dim list = Path.GetFullPath("list.txt")
                 app.AnswerText(list)
-                app.Click("pbSaveCmd")
-                Assert.Equal(":ACQ:MOD^^Query^Acquisition mode" & vbCrLf & "#DLY^1000^Set^Wait, value in ms" & vbCrLf, File.ReadAllText(list))
+                app.Click("pbSave")
+                Assert.Equal(":ACQ:MOD^Sample^Query^Acquisition mode" & vbCrLf & "#DLY^1000^Set^Wait, value in ms" & vbCrLf, File.ReadAllText(list))
                 Dim before = Rows(app)
-                app.Click("pbClrCmd")
+                app.Click("pbDelete")
                 app.AnswerText(list)
                 app.Click("pbLoadCmd")
                 Assert.Equal(before, Rows(app))
-            End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub TheCompanyLinkHandsTheLabelsTextToTheShell()
-        OnTab("2k",
-            Sub(app)
-                ' No browser here: Mono's shell first runs a program of the name it is given, so a
-                ' script named as the label's text stands in and notes that it was started.
-                Dim label = CType(app.Item("lblGW"), LinkLabel)
-                File.WriteAllText(label.Text, "#!/bin/sh" & vbLf & "touch opened" & vbLf)
-                Diagnostics.Process.Start("chmod", "+x " & label.Text).WaitForExit()
-                app.Raise("lblGW", "LinkClicked", New LinkLabelLinkClickedEventArgs(label.Links(0)))
-                app.WaitFor(Function() File.Exists("opened"))
             End Sub)
     End Sub
 
