@@ -1,5 +1,5 @@
 ''' <summary>
-''' Trigger settings. Each get or set is one call through CDSO with the key shown.
+''' Trigger settings. Each get is one call through CDSO with the key shown.
 ''' </summary>
 Public Class CTrigger
     Dim m_dso As CDSO
@@ -7,13 +7,10 @@ Public Class CTrigger
         m_dso = dso
     End Sub
 
-    Property level As String
+    ReadOnly Property level As String
         Get
             level = m_dso.GetProperty("TRIG_LEV")
         End Get
-        Set(ByVal value As String)
-            m_dso.SetProperty("TRIG_LEV", value)
-        End Set
     End Property
 
 End Class
