@@ -29,9 +29,6 @@ Partial Public Class frmGDS
         X_10000 = 8
         X_12500 = 9
         X_25000 = 10
-        X_Room = 11
-        X_1M = 12
-        X_2M = 13
     End Enum
     ' WorkItem values are the tabDSO page indexes; each must stay a single digit (see GetMsg).
     Enum WorkItem
