@@ -90,20 +90,25 @@ Public Class CommandTabTests
         OnTab("2k",
             Sub(app)
                 Put(app, "MOD", "AVER", "LENG")
-                ' Mono raises SelectedIndexChanged, with a neighbour already focused, while a selected
-                ' row is removed, and Up/Down then move the wrong row; so the row is left focused only.
+                app.Activate()
                 Dim lsv = CType(app.Item("lsvCmd"), ListView)
-                Pick(app, 2)
-                lsv.SelectedItems.Clear()
-                app.Click("pbUp")
-                Pick(app, 0)
-                lsv.SelectedItems.Clear()
-                app.Click("pbDown")
+                ' As the mouse does: a click on row i gives the list focus, then focus moves to
+                ' the button and the button is clicked.
+                Dim press = Sub(i As Integer, name As String)
+                                lsv.Focus()
+                                Pick(app, i)
+                                CType(app.Item(name), Button).Focus()
+                                CType(app.Item(name), Button).PerformClick()
+                            End Sub
+                press(2, "pbUp")
+                Assert.Equal({":ACQ:MOD", ":ACQ:LENG", ":ACQ:AVER"}, Rows(app).Select(Function(r) r.Split("|"c)(0)))
+                CType(app.Item("pbUp"), Button).PerformClick()
                 Assert.Equal({":ACQ:LENG", ":ACQ:MOD", ":ACQ:AVER"}, Rows(app).Select(Function(r) r.Split("|"c)(0)))
-                Pick(app, 1)
-                app.Click("pbRemove")
-                Assert.Equal({":ACQ:LENG", ":ACQ:AVER"}, Rows(app).Select(Function(r) r.Split("|"c)(0)))
-                app.Click("pbClrCmd")
+                press(1, "pbDown")
+                Assert.Equal({":ACQ:LENG", ":ACQ:AVER", ":ACQ:MOD"}, Rows(app).Select(Function(r) r.Split("|"c)(0)))
+                press(0, "pbRemove")
+                Assert.Equal({":ACQ:AVER", ":ACQ:MOD"}, Rows(app).Select(Function(r) r.Split("|"c)(0)))
+                app.Click("pbDelete")
                 Assert.Empty(Rows(app))
             End Sub)
     End Sub

@@ -53,10 +53,12 @@ Public Class LibraryJobsTests
     End Sub
 
     <Fact>
-    Public Sub ReadsNamedSettings()
+    Public Sub ReadsAndWritesNamedSettings()
         Using New Scope("2k")
             Dim dso As New CDSO
             dso.Open(3)
+            dso.ch2.couple = "GND"
+            Assert.Equal("GND", dso.ch2.couple)
             Assert.Equal("Full", dso.display.graticule)
         End Using
     End Sub
