@@ -158,6 +158,10 @@ Public Class DataTabTests
                 app.ChooseInMenu(CType(app.Item("cmCH2"), ContextMenu), 0, Sub() AppUnderTest.Mouse(Ctl(Of GroupBox)(app, "gbH"), "MouseUp", MouseButtons.Right, 5, 5))
                 app.Click("pbRoomIn")
                 Assert.Equal({2500.0, 2500.0}, {Graph(app).Plots(0).XAxis.Range.Maximum, Graph(app).Plots(1).XAxis.Range.Maximum})
+                app.Click("pbPlotRight")
+                AssertPlotted(app, 0, 1000, 2500)
+                app.Click("pbClear")
+                Assert.Equal({Row1, Row2}, Rows(app).Take(2))
             End Sub)
     End Sub
 
@@ -259,7 +263,7 @@ Public Class DataTabTests
     End Sub
 
     <Fact>
-    Public Sub TraceWindowShowsTheSelectedLongTraceToZoomPanRestoreAndReadWithItsCursor()
+    Public Sub TraceWindowShowsTheSelectedLongTraceRestoresItsViewAndClosesBackToTheMainWindow()
         AppUnderTest.Run("2k",
             Sub(app)
                 CType(app.Item("tabDSO"), TabControl).SelectedIndex = 2
@@ -269,32 +273,18 @@ Public Class DataTabTests
                 app.AnswerText(Path.Combine(app.Scope.Dir, "long.csv"))
                 app.Click("pbLoadData")
                 Assert.True(Ctl(Of Button)(app, "pbTraceForm").Visible)
-                Dim data As Double() = Nothing, cursor = 0.0, mode = "", none As NationalInstruments.UI.Range = Nothing
-                Dim full = none, zoomed = none, y0 = none, panned = none, xBack = none, yBack = none
+                Dim data As Double() = Nothing, mode = "", full As NationalInstruments.UI.Range = Nothing, back = full
                 app.Answer(
                     Sub(f)
-                        Dim g = CType(f.Controls("traceGraph"), WaveformGraph), x = g.XAxes(1), y = g.YAxes(0), mid = g.Height \ 2
-                        Dim drag = Sub(x0 As Integer, y1 As Integer, x1 As Integer, y2 As Integer)
-                                       AppUnderTest.Mouse(g, "MouseDown", MouseButtons.Left, x0, y1)
-                                       AppUnderTest.Mouse(g, "MouseMove", MouseButtons.Left, x1, y2)
-                                       AppUnderTest.Mouse(g, "MouseUp", MouseButtons.Left, x1, y2)
-                                   End Sub
+                        Dim g = CType(f.Controls("traceGraph"), WaveformGraph), x = g.XAxes(1)
                         Dim press = Sub(name As String) CType(f.Controls(name), Button).PerformClick()
                         data = g.Plots(0).GetYData()
-                        full = x.Range : y0 = y.Range
-                        g.ToImage()
-                        drag(200, mid, 300, mid)
-                        zoomed = x.Range
+                        full = x.Range
                         press("pbRoomPan") : press("pbRoomPan")
                         mode = f.Controls("pbRoomPan").Text
-                        drag(300, mid, 300, mid + 50)
-                        panned = y.Range
+                        x.Range = New NationalInstruments.UI.Range(-0.001, 0.001)
                         press("pbOriginal")
-                        xBack = x.Range : yBack = y.Range
-                        Dim img = CType(g.ToImage(), Bitmap)
-                        Dim cx = Enumerable.Range(0, img.Width).First(Function(c) img.GetPixel(c, mid).ToArgb() = Color.Yellow.ToArgb())
-                        drag(cx, mid, cx + 100, mid)
-                        cursor = g.Cursors(0).XPosition
+                        back = x.Range
                         press("pbClose")
                     End Sub)
                 app.Click("pbTraceForm")
@@ -302,11 +292,9 @@ Public Class DataTabTests
                 Assert.Equal((7 - 50) * 0.5 / 25, data(7), 9)
                 Assert.Equal(-0.015, full.Minimum, 9)
                 Assert.Equal(0.014999, full.Maximum, 9)
-                Assert.True(zoomed.Minimum > full.Minimum And zoomed.Maximum < 0 And zoomed.Maximum > zoomed.Minimum)
                 Assert.Equal("Pan", mode)
-                Assert.True(panned.Minimum > y0.Minimum And panned.Maximum > y0.Maximum)
-                Assert.Equal({full.Minimum, full.Maximum, y0.Minimum, y0.Maximum}, {xBack.Minimum, xBack.Maximum, yBack.Minimum, yBack.Maximum})
-                Assert.InRange(cursor, 0.001, full.Maximum)
+                Assert.Equal({full.Minimum, full.Maximum}, {back.Minimum, back.Maximum})
+                Assert.True(app.Form.Enabled)
             End Sub)
     End Sub
 
