@@ -56,6 +56,8 @@ Public Class ImageTabTests
                 app.Scope.Dispose()
                 app.Click("pbScan")
                 Assert.Equal({"No scope connected"}, Texts(app, "listDSO"))
+                CType(app.Item("listDSO"), ListBox).SelectedIndex = 0
+                Assert.Equal(0, app.Item("g_iSelectDSO"))
             End Sub)
     End Sub
 
@@ -183,6 +185,10 @@ Public Class ImageTabTests
                 app.Click("pbSaveAsTxt")
                 Dim nul = New String(ControlChars.NullChar, 3)
                 Assert.StartsWith("CH1" & nul & "Freq:1.00kHz" & nul & "Period:1.00mSec", System.IO.File.ReadAllText(file))
+                System.IO.File.WriteAllText(file, "kept")
+                app.Answer(Sub(f) CType(f.CancelButton, Button).PerformClick())
+                app.Click("pbSaveAsTxt")
+                Assert.Equal("kept", System.IO.File.ReadAllText(file))
                 app.Click("pbCopyTxt")
                 Assert.Contains("CH2   Freq:2.00kHz   Period:500.00uSec", Clipboard.GetText())
                 app.Click("pbCopyImg")
