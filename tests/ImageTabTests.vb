@@ -178,8 +178,10 @@ Public Class ImageTabTests
 
     <Fact>
     Public Sub MeasurementsSaveAsTextAndCopyTextAndImage()
-        OnImageTab("2k",
+        OnImageTab("1ka",
             Sub(app)
+                ' The virtual-panel layout uncovers the three buttons.
+                app.Click("pbVirtualPanel")
                 Dim file = NewFile("txt")
                 app.AnswerText(file)
                 app.Click("pbSaveAsTxt")
