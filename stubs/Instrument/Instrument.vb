@@ -202,28 +202,29 @@ Module Instrument
     End Function
 
     ''' <summary>
-    ''' :ACQn:MEM? reply. 1K/2K: #NL, sampling period (float32), position (int32), int16 samples, all
-    ''' big-endian, L counting the 8 bytes. 3K: the 20-field text header, then #NL and the samples.
+    ''' :ACQn:MEM? reply. 1K/2K: #NL, sampling period (float32), position (int32, the offset in screen
+    ''' counts as the reader adds it), int16 samples, all big-endian, L counting the 8 bytes. 3K: the
+    ''' 20-field text header, then #NL and the samples.
     ''' </summary>
     Function MemBlock(ByVal ch As Integer) As Byte()
         Dim n = If(fam.StartsWith("1"), 4000, CInt(Num(":ACQ:LENG")))
         Dim res = Num(":TIM:SCAL") * 10 / n
         Dim b As New MemoryStream
+        Dim p = ":CHAN" & ch
         If fam.StartsWith("3") Then
-            Dim p = ":CHAN" & ch
             Dim open = st(p & ":DISP") = "1"
             Dim h = {"Memory Length," & n, "IntpDistance,0", "Trigger Address," & n \ 2, "Trigger Level," & st(":TRIG:LEV"),
                 "Source,CH" & ch, "Vertical Units,V", "Vertical Scale," & If(open, st(p & ":SCAL"), "inf"),
                 "Probe," & {"1X", "10X", "100X"}(CInt(st(p & ":PROB"))), "Vertical Position," & If(open, st(p & ":OFFS"), "inf"),
                 "Horizontal Units,S", "Horizontal Scale," & st(":TIM:SCAL"), "Horizontal Position," & st(":TIM:DEL"),
-                "Horizontal Mode,Main", "SincET Mode,Real Time", "Sampling Period," & E(res),
-                "Horizontal Old Scale," & st(":TIM:SCAL"), "Horizontal Old Position," & st(":TIM:DEL"),
+                "Horizontal Mode," & {"Main", "Window", "WindowZoom", "Roll", "XY"}(CInt(st(":TIM:SWE"))), "SincET Mode,Real Time",
+                "Sampling Period," & E(res), "Horizontal Old Scale," & st(":TIM:SCAL"), "Horizontal Old Position," & st(":TIM:DEL"),
                 "Firmware," & st("*IDN").Split(","c)(3), "Time," & Now.ToString("HH:mm:ss", Inv), "Waveform Data"}
             Put(b, String.Join(";", h) & ";" & Head(2 * n))
         Else
             Put(b, Head(2 * n + 8))
             PutBE(b, BitConverter.GetBytes(CSng(res)))
-            PutBE(b, BitConverter.GetBytes(0))
+            PutBE(b, BitConverter.GetBytes(CInt(Num(p & ":OFFS") / Num(p & ":SCAL") * 25)))
         End If
         PutSamples(b, Trace(ch, n, Num(":TIM:DEL") - (n \ 2) * res, res))
         Return b.ToArray()
