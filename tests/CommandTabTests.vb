@@ -102,6 +102,8 @@ Public Class CommandTabTests
                             End Sub
                 press(2, "pbUp")
                 Assert.Equal({":ACQ:MOD", ":ACQ:LENG", ":ACQ:AVER"}, Rows(app).Select(Function(r) r.Split("|"c)(0)))
+                ' The moved row's cells are laid out on its own line, so Mono draws them.
+                Assert.Equal(lsv.Items(1).GetBounds(ItemBoundsPortion.Entire).Y, lsv.Items(1).SubItems(2).Bounds.Y)
                 CType(app.Item("pbUp"), Button).PerformClick()
                 Assert.Equal({":ACQ:LENG", ":ACQ:MOD", ":ACQ:AVER"}, Rows(app).Select(Function(r) r.Split("|"c)(0)))
                 press(1, "pbDown")

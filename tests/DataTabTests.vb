@@ -295,6 +295,8 @@ Public Class DataTabTests
                 Assert.Equal("Pan", mode)
                 Assert.Equal({full.Minimum, full.Maximum}, {back.Minimum, back.Maximum})
                 Assert.True(app.Form.Enabled)
+                app.Click("pbDelete")
+                Assert.False(Ctl(Of Button)(app, "pbTraceForm").Visible)
             End Sub)
     End Sub
 

@@ -574,12 +574,12 @@ Repeat:
     Private Sub pbUp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbUp.Click
         If g_iSelectItem > 0 Then
             Dim lvOne As New ListViewItem
-            ' The clone is inserted and the original removed, because a ListViewItem can belong to
-            ' only one list position. RemoveAt raises lsvCmd_SelectedIndexChanged, which may change
+            ' The row itself is removed and inserted again, because a ListViewItem can belong to
+            ' only one list position (a clone's cells are drawn empty under Mono). RemoveAt raises lsvCmd_SelectedIndexChanged, which may change
             ' g_iSelectItem, so the row is kept in i; g_iSelectItem then follows the moved row, so
             ' repeated clicks keep moving the same row.
             Dim i As Integer = g_iSelectItem
-            lvOne = lsvCmd.Items(i).Clone()
+            lvOne = lsvCmd.Items(i)
             lsvCmd.Items.RemoveAt(i)
             lsvCmd.Items.Insert(i - 1, lvOne)
             g_iSelectItem = i - 1
@@ -592,7 +592,7 @@ Repeat:
         If g_iSelectItem < g_iCmdCnt - 1 Then
             Dim lvOne As New ListViewItem
             Dim i As Integer = g_iSelectItem
-            lvOne = lsvCmd.Items(i).Clone()
+            lvOne = lsvCmd.Items(i)
             lsvCmd.Items.RemoveAt(i)
             lsvCmd.Items.Insert(i + 1, lvOne)
             g_iSelectItem = i + 1

@@ -60,6 +60,7 @@ Partial Public Class frmGDS
         g_iSelectPlot = 0
 
         trackPlot.Visible = False
+        pbTraceForm.Visible = False
 
         If Not g_DSO Is Nothing Then
 

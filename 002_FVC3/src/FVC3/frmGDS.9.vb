@@ -180,6 +180,7 @@ Partial Public Class frmGDS
             pbRoomIn.Enabled = False
             pbClear.Enabled = False
             trackPlot.Visible = False
+            pbTraceForm.Visible = False
             lblLeft.Visible = False
             lblRight.Visible = False
             pbWaveUp.Visible = False
