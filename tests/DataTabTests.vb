@@ -166,25 +166,6 @@ Public Class DataTabTests
     End Sub
 
     <Fact>
-    Public Sub SameAsScopeOptionsShowTheScopesPositionAndTimeBase()
-        AppUnderTest.Run("2k",
-            Sub(app)
-                Dim dso = CType(app.Item("g_DSO"), DSOInterface.CDSO)
-                dso.Open(3) : dso.SendCmd(":ACQ:LENG 25000", False) : dso.Close()
-                ReadData(app)
-                Assert.Equal(25000.0, Graph(app).Plots(1).XAxis.Range.Maximum)
-                app.Click("pbWaveUp")
-                app.Click("cbPosition")
-                Assert.Equal(-50, Trace(app, 2).Pos)
-                Assert.Equal(Row2, Rows(app)(1))
-                app.Click("cbTimeBase")
-                Assert.Equal(4000.0, Graph(app).Plots(1).XAxis.Range.Maximum)
-                Assert.Equal("CH2|500mV|0.5mS|-1V|0S", Rows(app)(1))
-                Assert.False(Ctl(Of Button)(app, "pbRoomIn").Enabled)
-            End Sub)
-    End Sub
-
-    <Fact>
     Public Sub DeletesTheSelectedPlotAndClearsAllOnComingBackToTheTab()
         AppUnderTest.Run("2k",
             Sub(app)

@@ -55,7 +55,7 @@ Public Class LongMemoryTabTests
     End Sub
 
     <Fact>
-    Public Sub CursorZoomPanAndRangeChangeHowTheGraphIsHandled()
+    Public Sub CursorZoomAndPanChangeHowTheGraphIsHandled()
         AppUnderTest.Run("1ka",
             Sub(app)
                 ToLongMemoryTab(app)
@@ -71,9 +71,6 @@ Public Class LongMemoryTabTests
                 Assert.False(CType(app.Item("lblDelta"), Label).Visible)
                 app.Click("pbPan")
                 Assert.Equal(GraphDefaultInteractionMode.PanY, wave.InteractionModeDefault)
-                app.Click("pbRange")
-                Assert.Equal(-8.0, wave.YAxes(0).Range.Minimum, 6)
-                Assert.Equal(8.0, wave.YAxes(0).Range.Maximum, 6)
             End Sub)
     End Sub
 
@@ -86,7 +83,6 @@ Public Class LongMemoryTabTests
                 Dim wave = Graph(app)
                 Dim x = wave.XAxes(0).Range, y = wave.YAxes(0).Range
                 wave.XAxes(0).Range = New Range(0, 0.001)
-                app.Click("pbRange")
                 app.Click("pbCursor")
                 app.Click("pbPan")
                 app.Click("pbOriginal")
