@@ -575,9 +575,9 @@ Repeat:
         If g_iSelectItem > 0 Then
             Dim lvOne As New ListViewItem
             ' The row itself is removed and inserted again, because a ListViewItem can belong to
-            ' only one list position (a clone's cells are drawn empty under Mono). RemoveAt raises lsvCmd_SelectedIndexChanged, which may change
-            ' g_iSelectItem, so the row is kept in i; g_iSelectItem then follows the moved row, so
-            ' repeated clicks keep moving the same row.
+            ' only one list position (a clone's cells are drawn empty under Mono). RemoveAt raises
+            ' lsvCmd_SelectedIndexChanged, which may change g_iSelectItem, so the row is kept in i;
+            ' g_iSelectItem then follows the moved row, so repeated clicks keep moving the same row.
             Dim i As Integer = g_iSelectItem
             lvOne = lsvCmd.Items(i)
             lsvCmd.Items.RemoveAt(i)
