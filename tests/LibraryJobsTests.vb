@@ -59,6 +59,9 @@ Public Class LibraryJobsTests
             dso.Open(3)
             dso.ch2.couple = "GND"
             Assert.Equal("GND", dso.ch2.couple)
+            ' A value outside the command's list is refused, and nothing is sent.
+            Assert.False(dso.SetProperty("C2_COUP", "Bogus"))
+            Assert.Equal("GND", dso.ch2.couple)
             Assert.Equal("Full", dso.display.graticule)
         End Using
     End Sub

@@ -89,6 +89,7 @@ Public Class CAcquire
         Dim bm As Bitmap
         bm = m_dso.ReadImg()
         bm.Save(sName)
+        bm.Dispose()
         Return True
     End Function
 

@@ -24,14 +24,14 @@ Public Class CCommand
         If (m_valueset.Count > 0) Then
             n = CInt(tmpVal) - m_min
             tmpVal = CStr(m_valueset(n))
-            tmpVal.Trim()
+            tmpVal = tmpVal.Trim()
         End If
         Return tmpVal
     End Function
 
     ''' <summary>
     ''' Numeric text goes out unchanged; other text is sent as its list position plus m_min, so the
-    ''' third entry with m_min 1 sends 3. Any exception returns False.
+    ''' third entry with m_min 1 sends 3. Text not in the list, or any exception, returns False.
     ''' </summary>
     Public Function SetProperty(ByVal value As String) As Boolean
         Dim n As Integer
@@ -47,6 +47,7 @@ Public Class CCommand
                         Exit For
                     End If
                 Next
+                If n = m_valueset.Count Then Return False
                 m = n + m_min
                 cmd = Me.m_cmd + " " + m.ToString
             End If

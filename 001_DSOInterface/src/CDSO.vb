@@ -996,8 +996,7 @@ Public Class CDSO
             Dim c As CCommand
             c = m_cmdList.Item(index)
             result = c.SetProperty(value)
-            ' True means no exception was thrown. The result of c.SetProperty is not returned.
-            Return True
+            Return result
         Catch ex As Exception
             Return False
         End Try
