@@ -92,6 +92,15 @@ Public Class ImageTabTests
                     Assert.True(CType(app.Item("pbRead"), Button).Enabled)
                 End Sub)
         Next
+        ' With the instrument gone, the read tries again until Stop ends it.
+        OnImageTab("1k",
+            Sub(app)
+                app.Scope.Dispose()
+                app.Click("pbRead")
+                Threading.Thread.Sleep(1000)
+                StopRead(app)
+                Assert.True(CType(app.Item("pbRead"), Button).Enabled)
+            End Sub)
     End Sub
 
     <Fact>

@@ -40,7 +40,15 @@ Public Class LongMemoryTabTests
     Public Sub CancelInTheWaitDialogEndsTheWaitAndLetsTheUserReadAgain()
         AppUnderTest.Run("1ka",
             Sub(app)
-                ToLongMemoryTab(app, 1)
+                ToLongMemoryTab(app)
+                ' With no channel ticked nothing is read, and the boxes and Read are given back.
+                For Each c In {1, 2}
+                    CType(app.Item("cbLMCH" & c), CheckBox).Checked = False
+                Next
+                app.Click("pbRead")
+                app.WaitFor(Function() Ended(app, "ReadThread"))
+                Assert.True(Enabled(app, "cbLMCH1") And Enabled(app, "cbLMCH2") And Enabled(app, "pbRead"))
+                CType(app.Item("cbLMCH1"), CheckBox).Checked = True
                 Dim trig As Integer
                 app.Answer(Sub(f) f.Invoke(Sub()
                                                CType(f.Controls("pbCancel"), Button).PerformClick()
@@ -105,6 +113,7 @@ Public Class LongMemoryTabTests
                 Assert.Equal(30000, plot.GetYData().Length)
                 Assert.Equal(0.98, plot.GetYData().Max(), 6)
                 Assert.Equal(-1.0, plot.GetYData().Min(), 6)
+                Assert.Equal(-1.0, plot.GetYData()(0), 6)
                 Assert.Equal(100, CType(app.Item("pBarLMCH2"), ProgressBar).Value)
                 Assert.True(Enabled(app, "pbSave") And Enabled(app, "pbDelete"))
             End Sub)

@@ -488,8 +488,10 @@ Public Class CDSO
                             bConProt = True
                         End If
                     Next
+                    key1.Close()
                 End If
             Next
+            reg.Close()
 
         Catch ex As Exception
         Finally
@@ -1082,6 +1084,7 @@ Public Class CDSO
                 Case Else
             End Select
         End While
+        m_xmlCmd.Close()
         If Not bGetCmd Then sValue = sRead
         Return sValue
 

@@ -204,8 +204,10 @@ Public Class CDSO
                             getPID = True
                         End If
                     Next
+                    RGSerial.Close()
                 End If
             Next
+            RG.Close()
         Catch e As System.Exception
             'Failed to find the registry and skip keys.
         Finally
@@ -477,6 +479,7 @@ Public Class CDSO
 
         Loop
 
+        m_xmlCmd.Close()
         If bFlgCMD = False Then
             ParseCmdStatus = sRead
         End If
@@ -599,13 +602,13 @@ Public Class CDSO
             strMsg = strMsg & "," & k.ToString
 
             ' Each sample is two bytes, and a first byte of 128 or more makes the second byte
-            ' negative. Example: bytes 255 and 246 give 246 - 255 = -9, plus iBase.
+            ' negative. Example: bytes 255 and 246 give 246 - 256 = -10, plus iBase.
             For iLoop = 0 To (iLoopMax * 500 - 1)
                 m = iLoop * 2
                 If byteCmd(m) < 128 Then
                     m_dData(iLoop) = byteCmd(m + 1) + iBase
                 Else
-                    m_dData(iLoop) = byteCmd(m + 1) - 255 + iBase
+                    m_dData(iLoop) = byteCmd(m + 1) - 256 + iBase
                 End If
             Next
             ' One extra point repeats the last sample, so m_dData needs iLoopMax * 500 + 1
@@ -748,7 +751,6 @@ Public Class CDSO
             moRS232.ClearInputBuffer()
             m_sDSOMsg = e.Message & "Image Data : i = " & i.ToString & _
             ", j = " & j.ToString
-            oStream = Nothing
 
         End Try
 

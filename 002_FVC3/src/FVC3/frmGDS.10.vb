@@ -193,6 +193,7 @@ Repeat:
             End Select
 
         End While
+        reader.Close()
         reader = Nothing
     End Sub
 
@@ -498,6 +499,7 @@ Repeat:
             End Select
 
         End While
+        reader.Close()
         reader = Nothing
     End Sub
 

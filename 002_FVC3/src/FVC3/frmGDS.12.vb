@@ -575,10 +575,15 @@ Partial Public Class frmGDS
 
         Next
 
-        ' With no channel selected, nothing is read. The memory depth is split between the
-        ' selected channels: 2,000,000 points for one channel, 1,000,000 each for two.
+        ' With no channel selected, nothing is read, and the port and controls are given back. The
+        ' memory depth is split between the selected channels: 2,000,000 points for one channel,
+        ' 1,000,000 each for two.
         Select Case DSOChCount
             Case 0
+                g_DSO.Close()
+                cbLMCH1.Enabled = True
+                cbLMCH2.Enabled = True
+                pbRead.Enabled = True
                 Exit Sub
             Case 1
                 ret = 2000000
@@ -622,9 +627,9 @@ Partial Public Class frmGDS
                         If bLM Then
                             bRdy = False
                             j = 0
-                            ' Only done before the first channel, once per second, until :ACQ:STAT
-                            ' returns a non-zero number. A reply that is not numeric makes CType
-                            ' throw.
+                            ' Done before the first channel read (before CH2 when CH1 is not read),
+                            ' once per second, until :ACQ:STAT returns a non-zero number. A reply
+                            ' that is not numeric makes CType throw.
                             While j = 0
                                 pbRead.Enabled = False
                                 j = CType(g_DSO.SendCmd(":ACQ:STAT", True), Integer)
@@ -644,6 +649,12 @@ Partial Public Class frmGDS
 
                         If bLM Then
                             bRdy = False
+                            ' j is still 0 here only when CH1 was not read.
+                            While j = 0
+                                pbRead.Enabled = False
+                                j = CType(g_DSO.SendCmd(":ACQ:STAT", True), Integer)
+                                System.Threading.Thread.Sleep(1000)
+                            End While
                             ret = g_DSO.ReadLongData(sCH, source2)
 
 
@@ -741,7 +752,7 @@ Partial Public Class frmGDS
 
         ' Raw samples are 25 counts per vertical division. With VertScale 0.5, a raw 50 becomes
         ' 1.0. Length above 2,000,000 would run past the buffer.
-        For j = 1 To Length - 1
+        For j = 0 To Length - 1
             source(j) = trace.m_dSource(j)
             source(j) = source(j) * VertScale / 25
         Next

@@ -172,6 +172,7 @@ Partial Class frmGDS
 
                 End Select
             End While
+            textReader.Close()
 
             bConnect = False
             bRec = False
@@ -350,7 +351,7 @@ Partial Class frmGDS
             Case WorkItem.g_ReadData
                 ' The firmware string must carry one character before the version, e.g. "V1.08"
                 ' gives "1.08", which is compared as 1.08.
-                If g_DSO.IsDSO3K AndAlso CSng(g_DSO.firmware.Substring(1, 4)) < 1.08 Then
+                If g_DSO.IsDSO3K AndAlso Val(g_DSO.firmware.Substring(1, 4)) < 1.08 Then
                     MessageBox.Show("Please upgrade the scope's firmware to V1.08 or above!")
                     ' Setting SelectedIndex raises this handler again, which saves messages and
                     ' switches the work item to g_Connect. Exit Select then skips the data-tab
@@ -465,8 +466,10 @@ Partial Class frmGDS
         Dim i As Integer
         Dim strDSO As String
         Try
-            ' The count restarts with each scan so iDSOPort lines up with the cleared list.
+            ' The count restarts with each scan so iDSOPort lines up with the cleared list, and no
+            ' port is chosen while the list is cleared, so the selection handler does nothing.
             iPortCnt = 0
+            g_iSelectDSO = 0
             listDSO.Items.Clear()
             ' Only ports 1 to 20 are probed. A port for which IsPortAvailable is false is never
             ' opened.
@@ -532,6 +535,7 @@ Partial Class frmGDS
     End Sub
 
     Private Sub ReadImg()
+Retry:
         Try
             g_DSO.Open(g_iSelectDSO)
             ' Applies the choice kept in g_InkSaver, which the radio buttons record even before
@@ -569,10 +573,10 @@ Partial Class frmGDS
             End While
             g_DSO.Close()
         Catch ex As Exception
-            ' On any error the port is closed and reading starts over from Open, so the loop ends
-            ' only through bRead or bWorking.
+            ' On any error the port is closed and reading starts over from Open while bRead and
+            ' bWorking are set, so the loop ends only through them.
             g_DSO.Close()
-            ReadImg()
+            If bRead And bWorking Then GoTo Retry
         End Try
     End Sub
 

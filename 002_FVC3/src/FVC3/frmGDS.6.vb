@@ -179,8 +179,11 @@ Partial Public Class frmGDS
             chkT = Nothing
             Exit Sub
         Catch ex As Exception
+            MessageBox.Show(ex.Message)
             g_DSO.Close()
             g_Err = False
+            bConnect = False
+            SetProgress(sCH, 0)
         Finally
             g_DSOMode = False
         End Try
