@@ -667,7 +667,7 @@ Public Class CDSO
         ' "V1.23" gives 1.23; non-numeric text gives 1. Read2KImg uses this to decide whether a
         ' length prefix comes first.
         If IsNumeric(m_sFirmware.Substring(1, 4)) Then
-            m_dVerNo = CDbl(m_sFirmware.Substring(1, 4))
+            m_dVerNo = Val(m_sFirmware.Substring(1, 4))
         Else
             m_dVerNo = 1
         End If
