@@ -35,7 +35,7 @@ Public Class CTrace
 
     Public Sub New(ByVal lenData As Integer, ByVal lenScope As Integer, ByVal shift As Integer, ByVal pos As Integer, ByVal sStatus As String, ByVal dData As Double())
         Dim i As Integer
-        Dim shift_data As Integer
+        Dim shift_data As Double
         Dim index As Integer
 
         m_iPos = pos
@@ -44,16 +44,15 @@ Public Class CTrace
         m_iScopeDataShift = shift
         m_iSourceDataLen = lenData
         Array.Copy(dData, m_dSource, m_iSourceDataLen)
-        ' Records over 25000 points are thinned by keeping every shift_data-th sample. The Integer
-        ' assignment rounds the quotient, so 100000 gives a step of 25 and 4000 points, while
-        ' 30000 gives 7.5, rounded to 8, and 3750 points.
+        ' Records over 25000 points are thinned to 4000 samples, one at each multiple of the step
+        ' shift_data: 100000 gives a step of 25, and 30000 a step of 7.5 (samples 0, 8, 15, ...).
         If lenData > 25000 Then
             m_iDataLen = 4000
             shift_data = m_iSourceDataLen / m_iDataLen
             index = 0
             For i = 0 To m_iSourceDataLen - 1
 
-                If i Mod shift_data = 0 Then
+                If i >= index * shift_data Then
                     m_dData(index) = dData(i)
                     index = index + 1
                 End If
@@ -114,7 +113,7 @@ Public Class CTrace
         m_iSourcePos = m_iPos
         Dim i As Integer
         Dim j As Integer
-        Dim shift_data As Integer
+        Dim shift_data As Double
         Dim str As String
         Dim arr As String()
 
@@ -170,7 +169,7 @@ Public Class CTrace
             shift_data = m_iSourceDataLen / m_iDataLen
             j = 0
             For i = 0 To m_iSourceDataLen - 1
-                If i Mod shift_data = 0 Then
+                If i >= j * shift_data Then
                     m_dData(j) = m_dSource(i)
                     j = j + 1
                 End If
@@ -203,6 +202,7 @@ Public Class CTrace
         m_iScopeDataShift = ReadStatusInfo("SCOPE DATA SHIFT")
         m_iDataLen = ReadStatusInfo("RECORD LENGTH")
         If m_iDataLen > m_dData.Length - 1 Then m_iDataLen = m_dData.Length - 1
+        m_iSourceDataLen = m_iDataLen
         If m_iScopeDataLen < 0 Then m_iScopeDataLen = 0
         If m_iScopeDataLen > m_dScopeData.Length - 1 Then m_iScopeDataLen = m_dScopeData.Length - 1
         If m_iScopeDataShift < 0 Then m_iScopeDataShift = 0
@@ -358,19 +358,21 @@ Public Class CTrace
     ''' </summary>
     Public Function ShiftData(ByVal shift As Double) As Boolean
         Dim n As Integer
-        For n = 0 To m_iDataLen
+        For n = 0 To m_iDataLen - 1
             m_dData(n) = m_dData(n) + shift
         Next
 
-        For n = 0 To m_iScopeDataLen
+        For n = 0 To m_iScopeDataLen - 1
             m_dScopeData(n) = m_dScopeData(n) + shift
         Next
+        Return True
 
     End Function
 
     ''' <summary>
     ''' Returns False without writing when the name is empty. Every value ends in a trailing comma,
-    ''' which the "Fast" read path trims.
+    ''' which the "Fast" read path trims; "Detail" in the header is written as "Fast" so the file
+    ''' reads back through that path.
     ''' </summary>
     Public Function SaveCSVFile(ByVal strFileName As String) As Boolean
         Dim rValue As Boolean
@@ -382,19 +384,19 @@ Public Class CTrace
             Exit Function
         End If
 
-        Dim sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
+        Using sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
 
-        sw.Write(m_strStatus.Trim)
-        sw.Write(ChrW(13) + ChrW(10))
+            sw.Write(m_strStatus.Replace("Detail", "Fast").Trim)
+            sw.Write(ChrW(13) + ChrW(10))
 
-        For i = 1 To m_iSourceDataLen - 1
+            For i = 1 To m_iSourceDataLen - 1
 
-            strData = m_dSource(i - 1).ToString() + "," + ChrW(13) + ChrW(10)
-            sw.Write(strData)
-        Next
-        sw.Write(m_dSource(m_iSourceDataLen - 1).ToString() + "," + ChrW(13) + ChrW(10))
+                strData = m_dSource(i - 1).ToString() + "," + ChrW(13) + ChrW(10)
+                sw.Write(strData)
+            Next
+            sw.Write(m_dSource(m_iSourceDataLen - 1).ToString() + "," + ChrW(13) + ChrW(10))
 
-        sw.Close()
+        End Using
         rValue = True
 
 
@@ -436,25 +438,25 @@ Public Class CTrace
             Exit Function
         End If
 
-        Dim sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
+        Using sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
 
-        sw.Write(strName.Trim)
-        sw.Write(ChrW(13) + ChrW(10))
+            sw.Write(strName.Trim)
+            sw.Write(ChrW(13) + ChrW(10))
 
-        For i = 1 To m_iSourceDataLen
-            dT = (-1 * n / 2 + i - 1) * dPeriod + dHP
-            str = dT.ToString()
-            str = String.Format("{0:E}", dT)
-            dV = m_dSource(i - 1) * dVS / 25
-            strData = dV.ToString()
+            For i = 1 To m_iSourceDataLen
+                dT = (-1 * n / 2 + i - 1) * dPeriod + dHP
+                str = dT.ToString()
+                str = String.Format("{0:E}", dT)
+                dV = m_dSource(i - 1) * dVS / 25
+                strData = dV.ToString()
 
-            ' Two decimals at most, so 0.5 V is written as 5E-1.
-            strData = String.Format(dV.ToString("0.##E+0"))
-            sw.Write(str + "," + strData + "," + ChrW(13) + ChrW(10))
+                ' Two decimals at most, so 0.5 V is written as 5E-1.
+                strData = String.Format(dV.ToString("0.##E+0"))
+                sw.Write(str + "," + strData + "," + ChrW(13) + ChrW(10))
 
-        Next
+            Next
 
-        sw.Close()
+        End Using
         rValue = True
 
 
