@@ -317,8 +317,9 @@ Partial Public Class frmGDS
             Else
                 iLeft = 0
             End If
-            For i = iLeft To iLen - 1
-                dCHData(i) = dCHData(i) + iPos
+            ' A zoomed window is moved to the start of the array, where the zoomed plot shows it.
+            For i = iLeft To iLeft + iLen - 1
+                dCHData(i - iLeft) = dCHData(i) + iPos
             Next
             ' Repeats the last sample into the next slot, so the array needs at least iLen + 1
             ' elements.
@@ -463,10 +464,10 @@ Partial Public Class frmGDS
             Else
                 iLeft = 0
             End If
-            For i = iLeft To iLen - 1
+            For i = iLeft To iLeft + iLen - 1
                 ' The offset is track bar value plus diff, applied to fresh data, so repeated
-                ' calls do not accumulate.
-                dCHData(i) = dCHData(i) + trackPlot.Value + diff
+                ' calls do not accumulate. A zoomed window is moved to the start of the array.
+                dCHData(i - iLeft) = dCHData(i) + trackPlot.Value + diff
             Next
             dCHData(iLen) = dCHData(iLen - 1)
 

@@ -214,11 +214,11 @@ Partial Public Class frmGDS
             g_iDataCnt = g_TraceCollection.Count
 
 
-            dWave = g_TraceCollection(g_iSelectPlot + 1).GetData(CTrace.TraceMode.g_General)
-
             If cbSameAsScope.Checked = True Then
+                dWave = g_TraceCollection(g_iSelectPlot + 1).GetData(CTrace.TraceMode.g_SameAsScope)
                 iDataLen = g_TraceCollection(g_iSelectPlot + 1).ScopeDataLen
             Else
+                dWave = g_TraceCollection(g_iSelectPlot + 1).GetData(CTrace.TraceMode.g_General)
                 iDataLen = g_TraceCollection(g_iSelectPlot + 1).DataLen
             End If
 
@@ -247,7 +247,7 @@ Partial Public Class frmGDS
         If g_bRoom = True Then
             If cmCH2.MenuItems.Count <> 0 Then
                 For i = 1 To g_TraceCollection.Count
-                    If cmCH2.MenuItems(i - 1).Checked = True Then
+                    If cmCH2.MenuItems(i - 1).Checked = True Or i = g_iSelectPlot + 1 Then
 
                         If cbSameAsScope.Checked = True Then
                             dWave = g_TraceCollection(i).GetData(CTrace.TraceMode.g_SameAsScope)
@@ -265,8 +265,8 @@ Partial Public Class frmGDS
                             waveDSO.YAxes(0).CustomDivisions(i).Value = iPos
                         End If
 
-                        g_TraceCollection(i).Left = g_dXPlotPos
-                        g_TraceCollection(i).Right = g_dXPlotPos + g_dPlotLen
+                        g_TraceCollection(i).Left = 0
+                        g_TraceCollection(i).Right = g_TraceCollection(i).DataLen
                         UpdateTimeBase(i - 1, icount)
                     End If
                 Next i
@@ -284,8 +284,8 @@ Partial Public Class frmGDS
                     waveDSO.YAxes(0).CustomDivisions(g_iSelectPlot + 1).Value = iPos
                 End If
 
-                g_TraceCollection(g_iSelectPlot + 1).Left()
-                g_TraceCollection(g_iSelectPlot + 1).Right()
+                g_TraceCollection(g_iSelectPlot + 1).Left = 0
+                g_TraceCollection(g_iSelectPlot + 1).Right = g_TraceCollection(g_iSelectPlot + 1).DataLen
                 UpdateTimeBase(g_iSelectPlot, icount)
             End If
             g_bRoom = False
