@@ -31,6 +31,14 @@ Public Class DataTabTests
         Return CType(app.Item(name), T)
     End Function
 
+    Shared Sub LoadLongCsv(ByVal app As AppUnderTest)
+        File.WriteAllText("long.csv", "Memory Length,30000," & vbCrLf & "Source,CH1," & vbCrLf & "Vertical Scale,5.000E-01," & vbCrLf &
+            "Vertical Position,0.000E+00," & vbCrLf & "Horizontal Position,0.000E+00," & vbCrLf & "Sampling Period,1.000E-06," & vbCrLf &
+            "Mode,Fast," & vbCrLf & "Waveform Data," & vbCrLf & String.Join(vbCrLf, Enumerable.Range(0, 30000).Select(Function(k) CStr(k Mod 100 - 50))) & vbCrLf)
+        app.AnswerText(Path.Combine(app.Scope.Dir, "long.csv"))
+        app.Click("pbLoadData")
+    End Sub
+
     ' Plot i shows trace i + 1's samples (general or same-as-scope) moved to its position.
     Shared Sub AssertPlotted(ByVal app As AppUnderTest, ByVal i As Integer, Optional ByVal first As Integer = 0, Optional ByVal n As Integer = 4000)
         Dim t = Trace(app, i + 1), y = Graph(app).Plots(i).GetYData(), d = t.GetData(CTrace.TraceMode.g_General)
@@ -134,6 +142,13 @@ Public Class DataTabTests
                 Assert.Equal({20, -25}, {Trace(app, 1).Pos, Trace(app, 2).Pos})
                 AssertPlotted(app, 0)
                 AssertPlotted(app, 1)
+                ' Loading a long trace keeps trace 2 zoomed; moved with it, it keeps its window.
+                app.Click("pbRoomIn")
+                LoadLongCsv(app)
+                app.ChooseInMenu(CType(app.Item("cmCH"), ContextMenu), 1, Sub() AppUnderTest.Mouse(track, "MouseUp", MouseButtons.Right, 5, 5))
+                app.Click("pbWaveUp")
+                Assert.Equal(-20, Trace(app, 2).Pos)
+                AssertPlotted(app, 1, 750, 2500)
             End Sub)
     End Sub
 
@@ -152,9 +167,17 @@ Public Class DataTabTests
                 AssertPlotted(app, 1, 1000, 2500)
                 app.Click("pbPlotLeft")
                 Assert.Equal("750", Ctl(Of Label)(app, "lblLeft").Text)
+                app.Click("pbPlotRight")
                 app.Click("pbClear")
                 Assert.Equal(4000.0, Graph(app).Plots(1).XAxis.Range.Maximum)
                 Assert.Equal(Row2, Rows(app)(1))
+                app.Click("pbRoomIn")
+                Assert.Equal("750", Ctl(Of Label)(app, "lblLeft").Text)
+                ' The group menu is built with trace 2 selected; trace 1, selected then, is zoomed and reset unticked.
+                app.ChooseInMenu(CType(app.Item("cmCH2"), ContextMenu), 1, Sub() AppUnderTest.Mouse(Ctl(Of GroupBox)(app, "gbH"), "MouseUp", MouseButtons.Right, 5, 5))
+                app.Click("pbCH1") : app.Click("pbRoomIn") : app.Click("pbClear")
+                Assert.Equal(4000.0, Graph(app).Plots(0).XAxis.Range.Maximum)
+                app.Click("pbCH2")
                 app.ChooseInMenu(CType(app.Item("cmCH2"), ContextMenu), 0, Sub() AppUnderTest.Mouse(Ctl(Of GroupBox)(app, "gbH"), "MouseUp", MouseButtons.Right, 5, 5))
                 app.Click("pbRoomIn")
                 Assert.Equal({2500.0, 2500.0}, {Graph(app).Plots(0).XAxis.Range.Maximum, Graph(app).Plots(1).XAxis.Range.Maximum})
@@ -227,8 +250,11 @@ Public Class DataTabTests
                     app.AnswerText(Path.Combine(app.Scope.Dir, name))
                     app.Click("pbLoadData")
                 Next
-                Assert.Equal({Row1, Row1}, Rows(app))
-                For i = 1 To 2
+                Trace(app, 2).SaveCSVFile("again.csv")
+                app.AnswerText(Path.Combine(app.Scope.Dir, "again.csv"))
+                app.Click("pbLoadData")
+                Assert.Equal({Row1, Row1, Row1}, Rows(app))
+                For i = 1 To 3
                     Assert.Equal(saved.Take(4000).Select(Function(v) Math.Round(v, 6)), Trace(app, i).GetData(CTrace.TraceMode.g_General).Take(4000).Select(Function(v) Math.Round(v, 6)))
                     AssertPlotted(app, i - 1)
                 Next
@@ -239,7 +265,11 @@ Public Class DataTabTests
                                                                          End Sub)
                 app.Click("pbLoadData")
                 Assert.True(refused)
-                Assert.Equal(2, Rows(app).Length)
+                Assert.Equal(3, Rows(app).Length)
+                File.WriteAllText("stored.csv", "RECORD LENGTH,3" & vbCrLf & "SCOPE DATA LENGTH,3" & vbCrLf & "SCOPE DATA SHIFT,0" & vbCrLf & "VERTICAL SCALE,5.000E-01" & vbCrLf &
+                    "VERTICAL POSITION,0" & vbCrLf & "TIME,VALUE" & vbCrLf & "0,1" & vbCrLf & "1,2" & vbCrLf & "2,3" & vbCrLf)
+                Assert.True(New CTrace("stored.csv", app.Form).SaveCSVFile("stored2.csv"))
+                Assert.Equal({"1,", "2,", "3,"}, File.ReadAllLines("stored2.csv").Skip(6))
             End Sub)
     End Sub
 
@@ -248,11 +278,7 @@ Public Class DataTabTests
         AppUnderTest.Run("2k",
             Sub(app)
                 CType(app.Item("tabDSO"), TabControl).SelectedIndex = 2
-                File.WriteAllText("long.csv", "Memory Length,30000," & vbCrLf & "Source,CH1," & vbCrLf & "Vertical Scale,5.000E-01," & vbCrLf &
-                    "Vertical Position,0.000E+00," & vbCrLf & "Horizontal Position,0.000E+00," & vbCrLf & "Sampling Period,1.000E-06," & vbCrLf &
-                    "Mode,Fast," & vbCrLf & "Waveform Data," & vbCrLf & String.Join(vbCrLf, Enumerable.Range(0, 30000).Select(Function(k) CStr(k Mod 100 - 50))) & vbCrLf)
-                app.AnswerText(Path.Combine(app.Scope.Dir, "long.csv"))
-                app.Click("pbLoadData")
+                LoadLongCsv(app)
                 Assert.True(Ctl(Of Button)(app, "pbTraceForm").Visible)
                 Dim data As Double() = Nothing, mode = "", full As NationalInstruments.UI.Range = Nothing, back = full
                 app.Answer(
