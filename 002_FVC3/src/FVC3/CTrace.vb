@@ -384,19 +384,19 @@ Public Class CTrace
             Exit Function
         End If
 
-        Using sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
+        Dim sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
 
-            sw.Write(m_strStatus.Replace("Detail", "Fast").Trim)
-            sw.Write(ChrW(13) + ChrW(10))
+        sw.Write(m_strStatus.Replace("Detail", "Fast").Trim)
+        sw.Write(ChrW(13) + ChrW(10))
 
-            For i = 1 To m_iSourceDataLen - 1
+        For i = 1 To m_iSourceDataLen - 1
 
-                strData = m_dSource(i - 1).ToString() + "," + ChrW(13) + ChrW(10)
-                sw.Write(strData)
-            Next
-            sw.Write(m_dSource(m_iSourceDataLen - 1).ToString() + "," + ChrW(13) + ChrW(10))
+            strData = m_dSource(i - 1).ToString() + "," + ChrW(13) + ChrW(10)
+            sw.Write(strData)
+        Next
+        sw.Write(m_dSource(m_iSourceDataLen - 1).ToString() + "," + ChrW(13) + ChrW(10))
 
-        End Using
+        sw.Close()
         rValue = True
 
 
@@ -438,25 +438,25 @@ Public Class CTrace
             Exit Function
         End If
 
-        Using sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
+        Dim sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
 
-            sw.Write(strName.Trim)
-            sw.Write(ChrW(13) + ChrW(10))
+        sw.Write(strName.Trim)
+        sw.Write(ChrW(13) + ChrW(10))
 
-            For i = 1 To m_iSourceDataLen
-                dT = (-1 * n / 2 + i - 1) * dPeriod + dHP
-                str = dT.ToString()
-                str = String.Format("{0:E}", dT)
-                dV = m_dSource(i - 1) * dVS / 25
-                strData = dV.ToString()
+        For i = 1 To m_iSourceDataLen
+            dT = (-1 * n / 2 + i - 1) * dPeriod + dHP
+            str = dT.ToString()
+            str = String.Format("{0:E}", dT)
+            dV = m_dSource(i - 1) * dVS / 25
+            strData = dV.ToString()
 
-                ' Two decimals at most, so 0.5 V is written as 5E-1.
-                strData = String.Format(dV.ToString("0.##E+0"))
-                sw.Write(str + "," + strData + "," + ChrW(13) + ChrW(10))
+            ' Two decimals at most, so 0.5 V is written as 5E-1.
+            strData = String.Format(dV.ToString("0.##E+0"))
+            sw.Write(str + "," + strData + "," + ChrW(13) + ChrW(10))
 
-            Next
+        Next
 
-        End Using
+        sw.Close()
         rValue = True
 
 
