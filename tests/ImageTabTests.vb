@@ -173,6 +173,11 @@ Public Class ImageTabTests
                 Dim msgs = Texts(app, "listMsg")
                 Assert.EndsWith("Recording started", msgs(msgs.Length - 2))
                 Assert.EndsWith("Recording saved", msgs.Last())
+                ' A recording stopped without saving it still lets a new one start.
+                app.Click("pbRec")
+                app.Answer(Sub(f) CType(f.CancelButton, Button).PerformClick())
+                app.Click("pbRecStop")
+                Assert.True(CType(app.Item("pbRec"), Button).Enabled)
             End Sub)
     End Sub
 
@@ -186,7 +191,7 @@ Public Class ImageTabTests
                 app.AnswerText(file)
                 app.Click("pbSaveAsTxt")
                 Dim nul = New String(ControlChars.NullChar, 3)
-                Assert.StartsWith("CH1" & nul & "Freq:1.00kHz" & nul & "Period:1.00mSec", System.IO.File.ReadAllText(file))
+                Assert.StartsWith("CH1" & nul & "Freq:1.00kHz" & nul & "Period:1.00mSec" & nul & "RiseTime:295.20uSec", System.IO.File.ReadAllText(file))
                 System.IO.File.WriteAllText(file, "kept")
                 app.Answer(Sub(f) CType(f.CancelButton, Button).PerformClick())
                 app.Click("pbSaveAsTxt")
@@ -207,6 +212,7 @@ Public Class ImageTabTests
             OnImageTab(family,
                 Sub(app)
                     Assert.True(CType(app.Item("pbVirtualPanel"), Button).Visible)
+                    Dim rec = CType(app.Item("gbRec"), GroupBox).Location
                     app.Click("pbVirtualPanel")
                     Assert.True(CType(app.Item("imgVirtual"), PictureBox).Visible)
                     ' The CH1 VOLT/DIV knob's right half, on each panel picture.
@@ -217,6 +223,9 @@ Public Class ImageTabTests
                     app.Raise("imgVirtual", "MouseWheel", New MouseEventArgs(MouseButtons.None, 0, knob.X, knob.Y, -120))
                     Dim dso = CType(app.Item("g_DSO"), DSOInterface.CDSO)
                     Assert.Equal(If(family = "1ka", "2.000E+00", "2000.00mV") & vbLf, dso.SendCmd(":CHAN1:SCAL", True))
+                    ' Leaving the panel puts the record group back where it was.
+                    app.Click("pbVirtualPanel")
+                    Assert.Equal(rec, CType(app.Item("gbRec"), GroupBox).Location)
                 End Sub)
         Next
     End Sub

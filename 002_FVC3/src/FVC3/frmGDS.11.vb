@@ -118,7 +118,7 @@ Partial Public Class frmGDS
                 capturer.CaptureRectHeight = Height
             Else
                 capturer.CaptureRectLeft = pictureDSO.Left + pageDisplay.Left + Left + tabDSO.Left + 5
-                capturer.CaptureRectTop = pictureDSO.PointToScreen(pictureDSO.Location()).Y
+                capturer.CaptureRectTop = pictureDSO.Parent.PointToScreen(pictureDSO.Location()).Y
                 capturer.CaptureRectWidth = pictureDSO.Width
                 capturer.CaptureRectHeight = pictureDSO.Height - 5
             End If
@@ -135,8 +135,9 @@ Partial Public Class frmGDS
     End Sub
 
     ''' <summary>
-    ''' Stops the recorder first so the temporary file is complete before it is copied. Any
-    ''' exception is swallowed.
+    ''' Stops the recorder first so the temporary file is complete before it is copied. Rec is
+    ''' offered again once the recorder stops, whether the recording is saved or not. An exception
+    ''' is shown in the message list.
     ''' </summary>
     Private Sub pbRecStop_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbRecStop.Click
         Try
@@ -147,6 +148,8 @@ Partial Public Class frmGDS
                 barRec.Visible = False
                 lblRec.Text = ""
                 Me.TopMost = False
+                pbRec.Enabled = True
+                pbRecStop.Enabled = False
             Else
                 lblMsg.Text = "System ideal..."
                 Exit Sub
@@ -163,13 +166,12 @@ Partial Public Class frmGDS
                 File.Copy(strTmpFile, sFile, True)
                 File.Delete(strTmpFile)
                 File.Delete(Path.GetTempPath & "Temp.wme")
-                pbRec.Enabled = True
-                pbRecStop.Enabled = False
                 Dim fi As New FileInfo(sFile)
                 AddMsg(7)
             End If
 
         Catch ex As Exception
+            listMsg.Items.Add(ex.Message)
         End Try
     End Sub
 
@@ -226,9 +228,9 @@ Partial Public Class frmGDS
             Dim sFo As String
             If Ret = Windows.Forms.DialogResult.OK Then
                 Dim sFile As String = dlgSave.FileName
-                ' The format comes from the last three characters and is case-sensitive. "JPG" or
-                ' ".jpeg" matches no branch, and nothing is written.
-                sFo = sFile.Substring(sFile.Length - 3, 3)
+                ' The format comes from the last three characters, in any case. ".jpeg" matches no
+                ' branch, and nothing is written.
+                sFo = sFile.Substring(sFile.Length - 3, 3).ToLower()
                 If sFile.Length <> 0 Then
                     If sFo.Equals("gif") Then g_bmpDSO.Save(sFile, System.Drawing.Imaging.ImageFormat.Gif)
                     If sFo.Equals("jpg") Then g_bmpDSO.Save(sFile, System.Drawing.Imaging.ImageFormat.Jpeg)
@@ -321,8 +323,8 @@ Partial Public Class frmGDS
 
     ''' <summary>
     ''' Converts a scope reply in "mantissa E exponent" form to an engineering-prefixed string. For
-    ''' example, "2.500E-04" gives iPIdx 5, mantissa "2.50" and power -4, which falls in the -6 to
-    ''' -3 band, so 2.50 * 10^2 = "250.00uSec". A reply with no "E" makes Substring throw, and the
+    ''' example, "2.952E-04" gives iPIdx 5, mantissa "2.952" and power -4, which falls in the -6 to
+    ''' -3 band, so 2.952 * 10^2 = "295.20uSec". A reply with no "E" makes Substring throw, and the
     ''' Catch returns the input unchanged.
     ''' </summary>
     Private Function ToUnit(ByVal sIn As String, ByVal u As UnitType) As String
@@ -344,9 +346,8 @@ Partial Public Class frmGDS
             End Select
             iPIdx = sIn.LastIndexOf("E")
             iLen = sIn.Length
-            ' The mantissa is the text up to, but not including, the character just before the
-            ' last "E".
-            dbValue = CDbl(sIn.Substring(0, iPIdx - 1))
+            ' The mantissa is the text before the last "E".
+            dbValue = CDbl(sIn.Substring(0, iPIdx))
             iPower = CInt(sIn.Substring(iPIdx + 1))
 
             ' An exponent below -9 matches no branch, so the empty string is returned.
@@ -389,8 +390,8 @@ Partial Public Class frmGDS
         Dim sChk As String
         Dim sSource As String
         Dim iIdx As Integer
+        Dim bReadLater As Boolean
         Try
-            Dim bReadLater As Boolean
             If bWorking = True Then
                 bReadLater = True
             Else
@@ -407,8 +408,11 @@ Partial Public Class frmGDS
             dlgSave.ShowDialog()
             Dim sFile As String = dlgSave.FileName
             ' A cancelled dialog leaves FileName empty and returns here, before the scope is
-            ' opened.
-            If sFile.Length = 0 Then Exit Sub
+            ' opened, resuming a read that was running.
+            If sFile.Length = 0 Then
+                If bReadLater Then pbRead_Click(Nothing, Nothing)
+                Exit Sub
+            End If
             g_DSO.Open()
             sChk = ""
             'Measure Source channel
@@ -442,7 +446,9 @@ Partial Public Class frmGDS
             End If
 
         Catch ex As Exception
-
+            listMsg.Items.Add(ex.Message)
+            g_DSO.Close()
+            If bReadLater Then pbRead_Click(Nothing, Nothing)
         End Try
     End Sub
 
@@ -495,6 +501,7 @@ Partial Public Class frmGDS
                 pbRead_Click(Nothing, Nothing)
             End If
         Catch ex As Exception
+            g_DSO.Close()
             If bReadLater Then
                 bRead = True
                 bWorking = True
@@ -532,6 +539,7 @@ Partial Public Class frmGDS
                 pbRead_Click(Nothing, Nothing)
             End If
         Catch ex As Exception
+            g_DSO.Close()
             If bReadLater Then
                 bRead = True
                 bWorking = True
@@ -602,18 +610,25 @@ Partial Public Class frmGDS
 
                 cmCH2.MenuItems.Clear()
                 For i = 1 To g_TraceCollection.Count
-                    'If channel is visible then add
+                    'If channel is visible then show it; a hidden one keeps its place, so item i - 1
+                    'is trace i
                     If g_CBCollection(i).Visible = True Then
                         cmCH2.MenuItems.Add("Trace " & i.ToString, AddressOf CM2MenuItem_Click)
                         iIdx += 1
+                    Else
+                        cmCH2.MenuItems.Add("Trace " & i.ToString, AddressOf CM2MenuItem_Click).Visible = False
                     End If
 
                 Next
 
             End If
             Me.cmCH2.MenuItems(g_iSelectPlot).Checked = True
-            ' iIdx counts only items added in this call. When the menu is not rebuilt it stays 0,
-            ' and the background goes white.
+            ' As in CM2MenuItem_Click, the background turns blue when more than one trace is
+            ' checked.
+            iIdx = 0
+            For i = 0 To cmCH2.MenuItems.Count - 1
+                If cmCH2.MenuItems(i).Checked Then iIdx += 1
+            Next i
             If iIdx > 1 Then
                 gbH.BackColor = Color.Blue
             Else
@@ -671,8 +686,9 @@ Partial Public Class frmGDS
     End Sub
 
     ''' <summary>
-    ''' Each non-empty line holds four fields separated by "^". A line with fewer fields throws, and
-    ''' lines added before it stay in the list.
+    ''' Each non-empty line holds four fields separated by "^". A line with fewer fields throws;
+    ''' the lines added before it stay in the list and are counted, and its own partial row is
+    ''' dropped.
     ''' </summary>
     Private Sub pbLoadCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbLoadCmd.Click
         Dim iIdx As Integer
@@ -711,6 +727,10 @@ Partial Public Class frmGDS
             g_iCmdCnt = iIdx
 
         Catch ex As Exception
+            If lsvCmd.Items.Count > g_iCmdCnt Then
+                lsvCmd.Items.RemoveAt(iIdx)
+                g_iCmdCnt = iIdx
+            End If
             MessageBox.Show(ex.Message)
         End Try
     End Sub
@@ -769,8 +789,8 @@ Partial Public Class frmGDS
             pbVirtualPanel.Left = 8
             pbVirtualPanel.Top = 8
 
-            gbRec.Left = 8
-            gbRec.Top = 280
+            gbRec.Left = c.X
+            gbRec.Top = c.Y
             ' The picture is sized from the page height. For example, a height of 400 gives 500 x
             ' 396, and Left is 95% of the leftover width.
             pictureDSO.Width = pageDisplay.Height * 1.25
@@ -837,8 +857,8 @@ Partial Public Class frmGDS
             pbVirtualPanel.Left = 8
             pbVirtualPanel.Top = 8
 
-            gbRec.Left = 8
-            gbRec.Top = 280
+            gbRec.Left = d.X
+            gbRec.Top = d.Y
             pictureDSO.Width = pageDisplay.Height * 1.25
             pictureDSO.Height = pageDisplay.Height * 0.99
             pictureDSO.Top = 0
