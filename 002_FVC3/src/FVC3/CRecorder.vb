@@ -44,77 +44,74 @@ Namespace FVC3
             xmlWriter.Indentation = 1
             xmlWriter.WriteStartDocument(False)
 
-            Try
-                Do While xmlReader.Read()
-                    Select Case xmlReader.NodeType
-                        Case XmlNodeType.Element
-                            xmlWriter.WriteStartElement(xmlReader.Name)
+            Do While xmlReader.Read()
+                Select Case xmlReader.NodeType
+                    Case XmlNodeType.Element
+                        xmlWriter.WriteStartElement(xmlReader.Name)
 
-                            ' Only self-closing elements are rewritten. Once a matching Name
-                            ' is written, Exit Do skips the element's remaining attributes, so
-                            ' the old Value is dropped. The Name attribute must therefore come
-                            ' before Value in the file.
-                            If xmlReader.IsEmptyElement = True Then
-                                If xmlReader.HasAttributes Then
-                                    Do While xmlReader.MoveToNextAttribute()
-                                        If xmlReader.Name = "Name" And xmlReader.Value = "Left" Then
-                                            xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
-                                            xmlWriter.WriteAttributeString("Value", x.ToString())
-                                            Exit Do
-                                        ElseIf xmlReader.Name = "Name" And xmlReader.Value = "Top" Then
-                                            xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
-                                            xmlWriter.WriteAttributeString("Value", y.ToString())
-                                            Exit Do
-                                        ElseIf xmlReader.Name = "Name" And xmlReader.Value = "Right" Then
-                                            xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
-                                            xmlWriter.WriteAttributeString("Value", (x + w).ToString())
-                                            Exit Do
-                                        ElseIf xmlReader.Name = "Name" And xmlReader.Value = "Bottom" Then
-                                            xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
-                                            xmlWriter.WriteAttributeString("Value", (y + h).ToString())
-                                            Exit Do
-                                        ElseIf xmlReader.Name = "LocalFileName" And xmlReader.Value = "c:\Temp.wmv" Then
-                                            xmlWriter.WriteAttributeString(xmlReader.Name, IO.Path.GetTempPath() & "Temp.wmv")
-                                        Else
-                                            xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
-                                        End If
-                                    Loop
-                                End If
-
-                                ' Empty elements have no EndElement node, so they are closed here.
-                                ' Other elements are closed in the EndElement case.
-                                xmlWriter.WriteEndElement()
-                            Else
-                                If xmlReader.HasAttributes Then
-                                    Do While xmlReader.MoveToNextAttribute()
+                        ' Only self-closing elements are rewritten. Once a matching Name is
+                        ' written, Exit Do skips the element's remaining attributes, so the old
+                        ' Value is dropped. The Name attribute must therefore come before Value in
+                        ' the file.
+                        If xmlReader.IsEmptyElement = True Then
+                            If xmlReader.HasAttributes Then
+                                Do While xmlReader.MoveToNextAttribute()
+                                    If xmlReader.Name = "Name" And xmlReader.Value = "Left" Then
                                         xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
-                                    Loop
-                                End If
+                                        xmlWriter.WriteAttributeString("Value", x.ToString())
+                                        Exit Do
+                                    ElseIf xmlReader.Name = "Name" And xmlReader.Value = "Top" Then
+                                        xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
+                                        xmlWriter.WriteAttributeString("Value", y.ToString())
+                                        Exit Do
+                                    ElseIf xmlReader.Name = "Name" And xmlReader.Value = "Right" Then
+                                        xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
+                                        xmlWriter.WriteAttributeString("Value", (x + w).ToString())
+                                        Exit Do
+                                    ElseIf xmlReader.Name = "Name" And xmlReader.Value = "Bottom" Then
+                                        xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
+                                        xmlWriter.WriteAttributeString("Value", (y + h).ToString())
+                                        Exit Do
+                                    ElseIf xmlReader.Name = "LocalFileName" And xmlReader.Value = "c:\Temp.wmv" Then
+                                        xmlWriter.WriteAttributeString(xmlReader.Name, IO.Path.GetTempPath() & "Temp.wmv")
+                                    Else
+                                        xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
+                                    End If
+                                Loop
                             End If
 
-                            If xmlReader.Name = "UserData" Then
-                                IsUserDataor = True
-                            End If
-
-                        Case XmlNodeType.Text
-
-                        Case XmlNodeType.EndElement
+                            ' Empty elements have no EndElement node, so they are closed here.
+                            ' Other elements are closed in the EndElement case.
                             xmlWriter.WriteEndElement()
-
-                            If xmlReader.Name = "UserData" Then
-                                IsUserDataor = False
+                        Else
+                            If xmlReader.HasAttributes Then
+                                Do While xmlReader.MoveToNextAttribute()
+                                    xmlWriter.WriteAttributeString(xmlReader.Name, xmlReader.Value)
+                                Loop
                             End If
+                        End If
 
-                        Case XmlNodeType.CDATA
-                            xmlWriter.WriteCData(xmlReader.Value)
-                    End Select
-                Loop
-            Finally
-                ' Closing flushes the file, which must be complete before Start loads it. Both
-                ' files are closed on an error too, so the next Start can write Temp.wme again.
-                xmlWriter.Close()
-                xmlReader.Close()
-            End Try
+                        If xmlReader.Name = "UserData" Then
+                            IsUserDataor = True
+                        End If
+
+                    Case XmlNodeType.Text
+
+                    Case XmlNodeType.EndElement
+                        xmlWriter.WriteEndElement()
+
+                        If xmlReader.Name = "UserData" Then
+                            IsUserDataor = False
+                        End If
+
+                    Case XmlNodeType.CDATA
+                        xmlWriter.WriteCData(xmlReader.Value)
+                End Select
+            Loop
+
+            ' Closing flushes the file, which must be complete before Start loads it.
+            xmlWriter.Close()
+            xmlReader.Close()
         End Sub
         ''' <summary>
         ''' The template FVC.wme is expected next to the executable.
