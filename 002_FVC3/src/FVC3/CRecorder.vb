@@ -111,6 +111,7 @@ Namespace FVC3
 
             ' Closing flushes the file, which must be complete before Start loads it.
             xmlWriter.Close()
+            xmlReader.Close()
         End Sub
         ''' <summary>
         ''' The template FVC.wme is expected next to the executable.
