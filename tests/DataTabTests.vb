@@ -185,6 +185,13 @@ Public Class DataTabTests
                 AssertPlotted(app, 0, 1000, 2500)
                 app.Click("pbClear")
                 Assert.Equal({Row1, Row2}, Rows(app).Take(2))
+                ' Traces read after the group menu was built are outside the group; the selected one zooms.
+                ReadData(app)
+                app.Answer(Sub(f) f.Close())
+                app.Click("pbRoomIn")
+                Assert.Equal(2500.0, Graph(app).Plots(3).XAxis.Range.Maximum)
+                app.Click("pbClear")
+                Assert.Equal(4000.0, Graph(app).Plots(3).XAxis.Range.Maximum)
             End Sub)
     End Sub
 

@@ -247,7 +247,7 @@ Partial Public Class frmGDS
         If g_bRoom = True Then
             If cmCH2.MenuItems.Count <> 0 Then
                 For i = 1 To g_TraceCollection.Count
-                    If cmCH2.MenuItems(i - 1).Checked = True Or i = g_iSelectPlot + 1 Then
+                    If (i <= cmCH2.MenuItems.Count AndAlso cmCH2.MenuItems(i - 1).Checked) Or i = g_iSelectPlot + 1 Then
 
                         If cbSameAsScope.Checked = True Then
                             dWave = g_TraceCollection(i).GetData(CTrace.TraceMode.g_SameAsScope)
@@ -391,7 +391,7 @@ Partial Public Class frmGDS
             ' After an exception here it remains disabled and g_bRoom stays False.
             trackPlot.Enabled = False
             If cmCH2.MenuItems.Count > 0 Then
-                For i = 1 To g_TraceCollection.Count
+                For i = 1 To cmCH2.MenuItems.Count
 
                     If cmCH2.MenuItems(i - 1).Checked = True Then
                         If i <> g_iSelectPlot + 1 Then
