@@ -614,7 +614,6 @@ Partial Public Class frmGDS
                     'is trace i
                     If g_CBCollection(i).Visible = True Then
                         cmCH2.MenuItems.Add("Trace " & i.ToString, AddressOf CM2MenuItem_Click)
-                        iIdx += 1
                     Else
                         cmCH2.MenuItems.Add("Trace " & i.ToString, AddressOf CM2MenuItem_Click).Visible = False
                     End If
@@ -625,7 +624,6 @@ Partial Public Class frmGDS
             Me.cmCH2.MenuItems(g_iSelectPlot).Checked = True
             ' As in CM2MenuItem_Click, the background turns blue when more than one trace is
             ' checked.
-            iIdx = 0
             For i = 0 To cmCH2.MenuItems.Count - 1
                 If cmCH2.MenuItems(i).Checked Then iIdx += 1
             Next i

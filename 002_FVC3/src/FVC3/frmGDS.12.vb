@@ -623,21 +623,20 @@ Partial Public Class frmGDS
                 If bCHStatus(k) Then
                     sCH = (k + 1).ToString
 
+                    If bLM Then
+                        bRdy = False
+                        ' Done before the first channel read, whichever it is, once per second,
+                        ' until :ACQ:STAT returns a non-zero number; j then stays non-zero. A reply
+                        ' that is not numeric makes CType throw.
+                        While j = 0
+                            pbRead.Enabled = False
+                            j = CType(g_DSO.SendCmd(":ACQ:STAT", True), Integer)
+                            System.Threading.Thread.Sleep(1000)
+                        End While
+
+                    End If
+
                     If k = 0 Then
-                        If bLM Then
-                            bRdy = False
-                            j = 0
-                            ' Done before the first channel read (before CH2 when CH1 is not read),
-                            ' once per second, until :ACQ:STAT returns a non-zero number. A reply
-                            ' that is not numeric makes CType throw.
-                            While j = 0
-                                pbRead.Enabled = False
-                                j = CType(g_DSO.SendCmd(":ACQ:STAT", True), Integer)
-                                System.Threading.Thread.Sleep(1000)
-                            End While
-
-                        End If
-
                         If bLM Then
                             ret = g_DSO.ReadLongData(sCH, source)
 
@@ -649,12 +648,6 @@ Partial Public Class frmGDS
 
                         If bLM Then
                             bRdy = False
-                            ' j is still 0 here only when CH1 was not read.
-                            While j = 0
-                                pbRead.Enabled = False
-                                j = CType(g_DSO.SendCmd(":ACQ:STAT", True), Integer)
-                                System.Threading.Thread.Sleep(1000)
-                            End While
                             ret = g_DSO.ReadLongData(sCH, source2)
 
 
