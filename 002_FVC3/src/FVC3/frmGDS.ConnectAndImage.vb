@@ -266,7 +266,7 @@ Partial Class frmGDS
         lsv.Columns.Add("Trigger Delay", 115, HorizontalAlignment.Center)
     End Sub
 
-    Private Sub tabfmDSO_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDSO.SelectedIndexChanged
+    Private Sub tabDSO_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles tabDSO.SelectedIndexChanged
         ' Leaving the image tab stops any running read before the work item changes.
         If g_iWorkItem = WorkItem.g_ReadImg Then
             pbStopRead_Click(Nothing, Nothing)
