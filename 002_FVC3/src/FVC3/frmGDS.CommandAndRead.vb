@@ -711,9 +711,9 @@ Repeat:
                         ' Joining waits for this channel's read to finish before the next channel
                         ' is set in g_strReadCH.
                         ReadThread.Join()
-                        ' If the channel 1 read leaves g_Err False, no other channel is read and
+                        ' If the channel 1 read leaves g_bReadOK False, no other channel is read and
                         ' the Y axis is not redrawn.
-                        If g_Err = False Then
+                        If g_bReadOK = False Then
                             Exit Sub
                         End If
                     End If

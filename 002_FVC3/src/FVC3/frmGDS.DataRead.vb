@@ -100,7 +100,7 @@ Partial Public Class frmGDS
         Try
             ' Set True while the link is open; only the closed-channel and exception paths set it
             ' back to False.
-            g_Err = True 'To show DSO is in use now
+            g_bReadOK = True 'To show DSO is in use now
             g_DSO.Open(g_iSelectDSO)
             If g_DSO.IsDSO1KA Then
                 bKA = True
@@ -148,7 +148,7 @@ Partial Public Class frmGDS
                 If sStatus.Contains("inf") Then
                     MessageBox.Show("Selected channel is closed!", "Error")
                     g_DSO.Close()
-                    g_Err = False
+                    g_bReadOK = False
 
                     bConnect = False
                     pbStopRead.Enabled = True
@@ -181,7 +181,7 @@ Partial Public Class frmGDS
         Catch ex As Exception
             MessageBox.Show(ex.Message)
             g_DSO.Close()
-            g_Err = False
+            g_bReadOK = False
             bConnect = False
             SetProgress(sCH, 0)
         Finally

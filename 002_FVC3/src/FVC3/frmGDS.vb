@@ -102,7 +102,7 @@ Partial Public Class frmGDS
     Private g_PBCollection As Collection   'Collecion of Progressbar connected with ShowData
     Private g_TrackDisable As Boolean                  'Track Plot Lock
     Private g_bKnobWave As Boolean
-    Private g_Err As Boolean
+    Private g_bReadOK As Boolean
     Private g_iCmdCnt As Integer
     Public g_iSelectItem As Integer
 #End Region
