@@ -12,7 +12,7 @@ Namespace FVC3
 Partial Public Class frmGDS
     Inherits System.Windows.Forms.Form
 
-    Private a, b, c, d, f, g As System.Drawing.Point
+    Private ptPicture3K, ptPicture1K, ptRec3K, ptRec1K, ptVPButton3K, ptVPButton1K As System.Drawing.Point
 
     Private Sub StopReadData()
         Try

@@ -741,9 +741,9 @@ Partial Public Class frmGDS
         Dim pt As Point
         Dim pt2 As Point
         If pbVirtualPanel.Left = 8 Then
-            a = pictureDSO.Location
-            c = gbRec.Location
-            f = pbVirtualPanel.Location
+            ptPicture3K = pictureDSO.Location
+            ptRec3K = gbRec.Location
+            ptVPButton3K = pbVirtualPanel.Location
             pt2.X = pictureDSO.Location.X + pictureDSO.Width
             pt2.Y = pictureDSO.Location.Y + pictureDSO.Height
 
@@ -787,8 +787,8 @@ Partial Public Class frmGDS
             pbVirtualPanel.Left = 8
             pbVirtualPanel.Top = 8
 
-            gbRec.Left = c.X
-            gbRec.Top = c.Y
+            gbRec.Left = ptRec3K.X
+            gbRec.Top = ptRec3K.Y
             ' The picture is sized from the page height. For example, a height of 400 gives 500 x
             ' 396, and Left is 95% of the leftover width.
             pictureDSO.Width = pageDisplay.Height * 1.25
@@ -808,9 +808,9 @@ Partial Public Class frmGDS
         Dim pt As Point
         Dim pt2 As Point
         If pbVirtualPanel.Left = 8 Then
-            b = pictureDSO.Location
-            d = gbRec.Location
-            g = pbVirtualPanel.Location
+            ptPicture1K = pictureDSO.Location
+            ptRec1K = gbRec.Location
+            ptVPButton1K = pbVirtualPanel.Location
             pt2.X = pictureDSO.Location.X + pictureDSO.Width
             pt2.Y = pictureDSO.Location.Y + pictureDSO.Height
 
@@ -855,8 +855,8 @@ Partial Public Class frmGDS
             pbVirtualPanel.Left = 8
             pbVirtualPanel.Top = 8
 
-            gbRec.Left = d.X
-            gbRec.Top = d.Y
+            gbRec.Left = ptRec1K.X
+            gbRec.Top = ptRec1K.Y
             pictureDSO.Width = pageDisplay.Height * 1.25
             pictureDSO.Height = pageDisplay.Height * 0.99
             pictureDSO.Top = 0
