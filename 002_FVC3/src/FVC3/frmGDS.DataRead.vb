@@ -68,7 +68,7 @@ Partial Public Class frmGDS
             Threading.Thread.Sleep(3000)
         End While
     End Sub
-    Private Sub CheckCHStatus(ByVal bCH As Boolean, ByVal sCH As String)
+    Private Sub SetCHDisplay(ByVal bCH As Boolean, ByVal sCH As String)
         Dim strCMD As String
         If bCH Then
             strCMD = ":CHAN" + sCH + ":DISP 1"

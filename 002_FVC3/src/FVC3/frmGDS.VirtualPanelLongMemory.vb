@@ -568,7 +568,7 @@ Partial Public Class frmGDS
         For k = 0 To 1
 
             sCH = (k + 1).ToString
-            CheckCHStatus(bCHStatus(k), CStr(k + 1))
+            SetCHDisplay(bCHStatus(k), CStr(k + 1))
             If bCHStatus(k) Then
                 DSOChCount = DSOChCount + 1
             End If
