@@ -95,7 +95,7 @@ Partial Public Class frmGDS
         Dim data() As Double = New Double(25000) {}
         Dim dWaveData() As Double = New Double(1999999) {}
         Dim cnt, test, iLen, iPos As Integer
-        Dim sCH, strReadCMD, strEnableCH As String
+        Dim sCH, strEnableCH As String
         Dim strStatus(25000) As String
         Try
             ' Set True while the link is open; only the closed-channel and exception paths set it
@@ -121,11 +121,10 @@ Partial Public Class frmGDS
             ' run past the data buffer. CInt raises on NaN or on values outside the Integer range,
             ' which sends the whole read to the Catch block.
             For cnt = 0 To iLen
-                data(cnt) = data(cnt)
                 test = CInt(data(cnt))
             Next
             SetProgress(sCH, 60)
-            Dim chkT As CTrace
+            Dim newTrace As CTrace
             If Not g_DSO.IsDSO3K Then
                 Dim sStatus As String
                 'Read other status informations
@@ -134,9 +133,9 @@ Partial Public Class frmGDS
                     ' Replaces the SAMPLERATE placeholder that ReadDSOStatus2 writes in this mode.
                     ' In this mode the trace length is fixed at 4000 with zero shift.
                     sStatus = sStatus.Replace("SAMPLERATE", g_DSO.resolution)
-                    chkT = New CTrace(iLen, 4000, 0, iPos, sStatus, data)
+                    newTrace = New CTrace(iLen, 4000, 0, iPos, sStatus, data)
                 Else
-                    chkT = New CTrace(iLen, g_DSO.GetScopeDataLen, g_DSO.GetScopeDataShift, iPos, sStatus, data) 'TRACE DATA
+                    newTrace = New CTrace(iLen, g_DSO.GetScopeDataLen, g_DSO.GetScopeDataShift, iPos, sStatus, data) 'TRACE DATA
                 End If
             Else 'DSO3K
                 Dim sStatus As String
@@ -157,11 +156,11 @@ Partial Public Class frmGDS
                     Exit Sub
                 End If
 
-                chkT = New CTrace(iLen, iLen, 0, iPos, sStatus, data) 'TRACE DATA
+                newTrace = New CTrace(iLen, iLen, 0, iPos, sStatus, data) 'TRACE DATA
             End If
             ' A VB Collection is 1-based, so the trace for plot n is Item(n + 1). It must be added
             ' before PlotCH, since WriteStatus reads it.
-            g_TraceCollection.Add(chkT) 'add new object trace to collection
+            g_TraceCollection.Add(newTrace) 'add new object trace to collection
 
             ' Set before PlotCH because WriteStatus takes the memory length and sampling period
             ' from the selected plot's trace.
@@ -176,7 +175,7 @@ Partial Public Class frmGDS
 
             g_DSO.Close()
             SetProgress(sCH, 100)
-            chkT = Nothing
+            newTrace = Nothing
             Exit Sub
         Catch ex As Exception
             MessageBox.Show(ex.Message)
@@ -185,7 +184,7 @@ Partial Public Class frmGDS
             bConnect = False
             SetProgress(sCH, 0)
         Finally
-            g_DSOMode = False
+            g_DSOMode = Mode.IdleMode
         End Try
     End Sub
 
