@@ -529,47 +529,47 @@ Partial Public Class frmGDS
             ' Zoom is disabled for 250 and 500 points.
             Select Case iDataLen
                 Case 250
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(0)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_250)
                     g_PlotXRange(iIndex) = XRange.X_250
                     lblRight.Text = "250"
                     pbRoomIn.Enabled = False
                 Case 500
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(1)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_500)
                     g_PlotXRange(iIndex) = XRange.X_500
                     lblRight.Text = "500"
                     pbRoomIn.Enabled = False
                 Case 1250
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(3)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_1250)
                     g_PlotXRange(iIndex) = XRange.X_1250
                     lblRight.Text = "1250"
                     pbRoomIn.Enabled = True
                 Case 2500
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(4)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_2500)
                     g_PlotXRange(iIndex) = XRange.X_2500
                     lblRight.Text = "2500"
                     pbRoomIn.Enabled = True
                 Case 4000 'Default display 
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(5)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_4000)
                     g_PlotXRange(iIndex) = XRange.X_4000
                     lblRight.Text = "4000"
                     pbRoomIn.Enabled = True
                 Case 5000
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(6)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_5000)
                     g_PlotXRange(iIndex) = XRange.X_5000
                     lblRight.Text = "5000"
                     pbRoomIn.Enabled = True
                 Case 6250
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(7)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_6250)
                     g_PlotXRange(iIndex) = XRange.X_6250
                     lblRight.Text = "6250"
                     pbRoomIn.Enabled = True
                 Case 12500
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(9) 'X_12500
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_12500) 'X_12500
                     g_PlotXRange(iIndex) = XRange.X_12500
                     lblRight.Text = "12500"
                     pbRoomIn.Enabled = True
                 Case 25000
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(10) 'X_25000
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_25000) 'X_25000
                     g_PlotXRange(iIndex) = XRange.X_25000
                     lblRight.Text = "25000"
                     pbRoomIn.Enabled = True
