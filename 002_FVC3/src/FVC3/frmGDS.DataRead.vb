@@ -611,7 +611,7 @@ Partial Public Class frmGDS
             waveDSO.Plots.Item(10).Visible = False
             waveDSO.Plots.Item(g_iSelectPlot).Visible = True
             lblLeft.Text = "0"
-            lblRight.Text = CType(CType(waveDSO.Plots.Item(g_iSelectPlot), NationalInstruments.UI.XYPlot).XAxis, NationalInstruments.UI.XAxis).Range.Maximum
+            lblRight.Text = waveDSO.Plots.Item(g_iSelectPlot).XAxis.Range.Maximum
             g_bRoom = False
         End If
     End Sub
