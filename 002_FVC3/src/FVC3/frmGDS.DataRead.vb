@@ -400,7 +400,7 @@ Partial Public Class frmGDS
     End Function
 
     Private Function ShowSci(ByVal strSci As String) As String
-        Dim i As Double, value1 As Integer
+        Dim dMantissa As Double, iExp As Integer
         Dim pos As Integer
         Dim ret As String
         Dim strTemp As String = strSci.ToUpper
@@ -408,45 +408,45 @@ Partial Public Class frmGDS
         ' mantissa is scaled into an engineering prefix, e.g. "2.5E-4" gives 2.5 × 100 = "250u".
         ' Exponents outside -10..2 return "".
         pos = strTemp.IndexOf("E")
-        i = CDbl(strTemp.Substring(0, pos))
-        value1 = CInt(strTemp.Substring(pos + 1, strSci.Length - pos - 1))
+        dMantissa = CDbl(strTemp.Substring(0, pos))
+        iExp = CInt(strTemp.Substring(pos + 1, strSci.Length - pos - 1))
         ret = ""
-        Select Case value1
+        Select Case iExp
             Case 2
-                i = i * 100
-                ret = i.ToString
+                dMantissa = dMantissa * 100
+                ret = dMantissa.ToString
             Case 1
-                i = i * 10
-                ret = i.ToString
+                dMantissa = dMantissa * 10
+                ret = dMantissa.ToString
             Case 0
-                ret = i.ToString
+                ret = dMantissa.ToString
             Case -1
-                i = i * 100
-                ret = i.ToString + "m"
+                dMantissa = dMantissa * 100
+                ret = dMantissa.ToString + "m"
             Case -2
-                i = i * 10
-                ret = i.ToString + "m"
+                dMantissa = dMantissa * 10
+                ret = dMantissa.ToString + "m"
             Case -3
-                ret = i.ToString + "m"
+                ret = dMantissa.ToString + "m"
             Case -4
-                i = i * 100
-                ret = i.ToString + "u"
+                dMantissa = dMantissa * 100
+                ret = dMantissa.ToString + "u"
             Case -5
-                i = i * 10
-                ret = i.ToString + "u"
+                dMantissa = dMantissa * 10
+                ret = dMantissa.ToString + "u"
             Case -6
-                ret = i.ToString + "u"
+                ret = dMantissa.ToString + "u"
             Case -7
-                i = i * 100
-                ret = i.ToString + "n"
+                dMantissa = dMantissa * 100
+                ret = dMantissa.ToString + "n"
             Case -8
-                i = i * 10
-                ret = i.ToString + "n"
+                dMantissa = dMantissa * 10
+                ret = dMantissa.ToString + "n"
             Case -9
-                ret = i.ToString + "n"
+                ret = dMantissa.ToString + "n"
             Case -10
-                i = i / 10
-                ret = i.ToString + "n"
+                dMantissa = dMantissa / 10
+                ret = dMantissa.ToString + "n"
         End Select
         Return ret
     End Function
