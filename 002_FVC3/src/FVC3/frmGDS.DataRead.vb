@@ -488,13 +488,13 @@ Partial Public Class frmGDS
         ' sampling period of 1e-6 give 2000 × 1e-6 / 5 = 4e-4, shown through PutD.
         Dim iLen As Double = g_TraceCollection.Item(g_iSelectPlot + 1).ReadStatusInfo("Memory Length") / 2
         Dim dblPeriod As Double
-        Dim dblFreq As Double
+        Dim dblSamplePeriod As Double
         Dim dblTime As Double
         Dim pos As Double
         'Fix Time Error, if it is not W=4000
         If iLen > 0 Then
-            dblFreq = g_TraceCollection.Item(g_iSelectPlot + 1).ReadStatusInfo("Sampling Period")
-            dblTime = iLen * dblFreq
+            dblSamplePeriod = g_TraceCollection.Item(g_iSelectPlot + 1).ReadStatusInfo("Sampling Period")
+            dblTime = iLen * dblSamplePeriod
             dblPeriod = dblTime / 5
 
             lsvStatus.Items(index).SubItems.Add(Me.PutD(dblPeriod) & "S")
