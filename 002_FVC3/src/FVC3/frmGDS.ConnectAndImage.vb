@@ -304,7 +304,6 @@ Partial Class frmGDS
                     pbPrint.Enabled = True
                     pbScreen.Enabled = True
                     pbDelete.Enabled = False
-                    Dim strFile As String = g_DSO.modelname
                     If g_DSO.IsVPDislay Then
                         pbVirtualPanel.Visible = True
                     Else
