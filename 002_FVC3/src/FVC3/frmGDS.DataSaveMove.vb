@@ -215,7 +215,6 @@ Partial Public Class frmGDS
                 Exit Function
             End If
 
-            Dim strChk As String
             If sRx(len - 2) = "m" Then
                 GetD = CDbl(sRx.Remove(len - 2, 2)) / 1000
             ElseIf sRx(len - 2) = "u" Then
@@ -276,7 +275,7 @@ Partial Public Class frmGDS
 
         dblVolts = GetD(strSensitivity)
 
-        dblVal = CDbl((pos * dblVolts) / 25.0)
+        dblVal = (pos * dblVolts) / 25.0
         strVal = PutD(dblVal)
         Return strVal
     End Function
@@ -293,7 +292,6 @@ Partial Public Class frmGDS
         Dim iLen As Integer
         Dim iLeft As Integer
         Dim bApplyWave As Boolean = False
-        bApplyWave = False
         Dim iCurPos As Integer
         iCurPos = CInt(g_TraceCollection(index + 1).Pos)
         ' The label acts as the carrier for the current position, so its text must hold a whole
@@ -381,7 +379,6 @@ Partial Public Class frmGDS
         Try
             '' Move all plot except g_iSelectPlot
             Dim k As Integer
-            Dim iResult As Integer
             ' Checked menu items are linked plots. They are moved first, and the selected plot is
             ' moved last so the track bar ends on its position. Each click moves 5 units, a fifth
             ' of a division.
@@ -395,7 +392,7 @@ Partial Public Class frmGDS
                 Next k
             End If
 
-            iResult = MovePlotByStep(g_iSelectPlot, -5, True)
+            MovePlotByStep(g_iSelectPlot, -5, True)
         Catch ee As Exception
 
         End Try
@@ -406,7 +403,6 @@ Partial Public Class frmGDS
         g_bKnobWave = False
         Try
             Dim k As Integer
-            Dim iResult As Integer
             If cmCH.MenuItems.Count > 0 Then
                 For k = 0 To cmCH.MenuItems.Count - 1
                     If k <> g_iSelectPlot Then
@@ -416,7 +412,7 @@ Partial Public Class frmGDS
                     End If
                 Next k
             End If
-            iResult = MovePlotByStep(g_iSelectPlot, 5, True)
+            MovePlotByStep(g_iSelectPlot, 5, True)
 
         Catch ee As Exception
 
