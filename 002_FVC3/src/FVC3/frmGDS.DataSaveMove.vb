@@ -236,22 +236,22 @@ Partial Public Class frmGDS
     ''' gives "500m". Magnitudes of 1 or more, or below 1e-9, get no prefix.
     ''' </summary>
     Private Function PutD(ByVal dVal As Double) As String
-        Dim dtmp As Double
+        Dim dAbs As Double
 
         If dVal > 0 Then
-            dtmp = dVal
+            dAbs = dVal
         Else
-            dtmp = -1 * dVal
+            dAbs = -1 * dVal
         End If
 
         Try
-            If dtmp = 0 Then
+            If dAbs = 0 Then
                 PutD = "0"
-            ElseIf (dtmp < 1.0) And (dtmp >= 0.001) Then
+            ElseIf (dAbs < 1.0) And (dAbs >= 0.001) Then
                 PutD = (dVal * 1000).ToString + "m"
-            ElseIf (dtmp < 0.001) And (dtmp >= 0.000001) Then
+            ElseIf (dAbs < 0.001) And (dAbs >= 0.000001) Then
                 PutD = (dVal * 1000000).ToString + "u"
-            ElseIf (dtmp < 0.000001) And (dtmp >= 0.000000001) Then
+            ElseIf (dAbs < 0.000001) And (dAbs >= 0.000000001) Then
                 PutD = (dVal * 1000000000).ToString + "n"
             Else
                 PutD = dVal.ToString
