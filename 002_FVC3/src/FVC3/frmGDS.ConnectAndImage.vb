@@ -65,8 +65,8 @@ Partial Class frmGDS
     Private Sub InitialFVC()
         Try
             'Set up UI interface
-            Dim iPageIndex As Integer
-            Dim iData As Integer
+            Dim iSection As Integer
+            Dim iElement As Integer
             Dim strName As String
             Dim textReader As XmlTextReader
             Dim ctrl As Control
@@ -83,31 +83,31 @@ Partial Class frmGDS
                         ' UI/MSG and Name/Caption/Show elements seen. So a Name must come before
                         ' its Caption or Show, and UI or MSG before both.
                         If textReader.Name = "Name" Then
-                            iData = 0
+                            iElement = 0
                         End If
                         If textReader.Name = "Caption" Then
-                            iData = 1
+                            iElement = 1
                         End If
                         If textReader.Name = "Show" Then
-                            iData = 2
+                            iElement = 2
                         End If
                         If textReader.Name = "UI" Then
-                            iPageIndex = 0
+                            iSection = 0
                         End If
                         If textReader.Name = "MSG" Then
-                            iPageIndex = 1
+                            iSection = 1
                         End If
 
                     Case XmlNodeType.Text
 
-                        If iPageIndex = 0 Then
-                            If iData = 0 Then
+                        If iSection = 0 Then
+                            If iElement = 0 Then
                                 ' strName keeps the last Name text until the next Name, so a
                                 ' Caption with no Name of its own is applied to the previous
                                 ' control.
                                 strName = textReader.Value
                             End If
-                            If iData = 1 Then
+                            If iElement = 1 Then
                                 If strName = "Print" Then ttFVC.SetToolTip(pbPrint, textReader.Value) : miPrint.Text = textReader.Value
                                 If strName = "Close" Then ttFVC.SetToolTip(pbClose, textReader.Value)
                                 If strName = "Delete" Then ttFVC.SetToolTip(pbDelete, textReader.Value)
@@ -151,14 +151,14 @@ Partial Class frmGDS
                                 End If
                             End If
 
-                        ElseIf iPageIndex = 1 Then
-                            If iData = 0 Then
+                        ElseIf iSection = 1 Then
+                            If iElement = 0 Then
                                 strName = textReader.Value
                             End If
 
                             ' Under MSG only Show text is kept, filling g_strMsg slots 0 to 7.
-                            ' "Stop" is also a UI name, and iPageIndex keeps the two apart.
-                            If iData = 2 Then
+                            ' "Stop" is also a UI name, and iSection keeps the two apart.
+                            If iElement = 2 Then
                                 If strName = "DSO Not Connect" Then g_strMsg(0) = textReader.Value
                                 If strName = "Start" Then g_strMsg(1) = textReader.Value
                                 If strName = "Com Port" Then g_strMsg(2) = textReader.Value
