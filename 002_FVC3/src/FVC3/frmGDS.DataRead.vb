@@ -12,7 +12,7 @@ Namespace FVC3
 Partial Public Class frmGDS
     Inherits System.Windows.Forms.Form
 
-    Private a, b, c, d, f, g As System.Drawing.Point
+    Private ptPicture3K, ptPicture1K, ptRec3K, ptRec1K, ptVPButton3K, ptVPButton1K As System.Drawing.Point
 
     Private Sub StopReadData()
         Try
@@ -68,7 +68,7 @@ Partial Public Class frmGDS
             Threading.Thread.Sleep(3000)
         End While
     End Sub
-    Private Sub CheckCHStatus(ByVal bCH As Boolean, ByVal sCH As String)
+    Private Sub SetCHDisplay(ByVal bCH As Boolean, ByVal sCH As String)
         Dim strCMD As String
         If bCH Then
             strCMD = ":CHAN" + sCH + ":DISP 1"
@@ -95,12 +95,12 @@ Partial Public Class frmGDS
         Dim data() As Double = New Double(25000) {}
         Dim dWaveData() As Double = New Double(1999999) {}
         Dim cnt, test, iLen, iPos As Integer
-        Dim sCH, strReadCMD, strEnableCH As String
+        Dim sCH, strEnableCH As String
         Dim strStatus(25000) As String
         Try
             ' Set True while the link is open; only the closed-channel and exception paths set it
             ' back to False.
-            g_Err = True 'To show DSO is in use now
+            g_bReadOK = True 'To show DSO is in use now
             g_DSO.Open(g_iSelectDSO)
             If g_DSO.IsDSO1KA Then
                 bKA = True
@@ -121,11 +121,10 @@ Partial Public Class frmGDS
             ' run past the data buffer. CInt raises on NaN or on values outside the Integer range,
             ' which sends the whole read to the Catch block.
             For cnt = 0 To iLen
-                data(cnt) = data(cnt)
                 test = CInt(data(cnt))
             Next
             SetProgress(sCH, 60)
-            Dim chkT As CTrace
+            Dim newTrace As CTrace
             If Not g_DSO.IsDSO3K Then
                 Dim sStatus As String
                 'Read other status informations
@@ -134,9 +133,9 @@ Partial Public Class frmGDS
                     ' Replaces the SAMPLERATE placeholder that ReadDSOStatus2 writes in this mode.
                     ' In this mode the trace length is fixed at 4000 with zero shift.
                     sStatus = sStatus.Replace("SAMPLERATE", g_DSO.resolution)
-                    chkT = New CTrace(iLen, 4000, 0, iPos, sStatus, data)
+                    newTrace = New CTrace(iLen, 4000, 0, iPos, sStatus, data)
                 Else
-                    chkT = New CTrace(iLen, g_DSO.GetScopeDataLen, g_DSO.GetScopeDataShift, iPos, sStatus, data) 'TRACE DATA
+                    newTrace = New CTrace(iLen, g_DSO.GetScopeDataLen, g_DSO.GetScopeDataShift, iPos, sStatus, data) 'TRACE DATA
                 End If
             Else 'DSO3K
                 Dim sStatus As String
@@ -148,7 +147,7 @@ Partial Public Class frmGDS
                 If sStatus.Contains("inf") Then
                     MessageBox.Show("Selected channel is closed!", "Error")
                     g_DSO.Close()
-                    g_Err = False
+                    g_bReadOK = False
 
                     bConnect = False
                     pbStopRead.Enabled = True
@@ -157,11 +156,11 @@ Partial Public Class frmGDS
                     Exit Sub
                 End If
 
-                chkT = New CTrace(iLen, iLen, 0, iPos, sStatus, data) 'TRACE DATA
+                newTrace = New CTrace(iLen, iLen, 0, iPos, sStatus, data) 'TRACE DATA
             End If
             ' A VB Collection is 1-based, so the trace for plot n is Item(n + 1). It must be added
             ' before PlotCH, since WriteStatus reads it.
-            g_TraceCollection.Add(chkT) 'add new object trace to collection
+            g_TraceCollection.Add(newTrace) 'add new object trace to collection
 
             ' Set before PlotCH because WriteStatus takes the memory length and sampling period
             ' from the selected plot's trace.
@@ -176,16 +175,16 @@ Partial Public Class frmGDS
 
             g_DSO.Close()
             SetProgress(sCH, 100)
-            chkT = Nothing
+            newTrace = Nothing
             Exit Sub
         Catch ex As Exception
             MessageBox.Show(ex.Message)
             g_DSO.Close()
-            g_Err = False
+            g_bReadOK = False
             bConnect = False
             SetProgress(sCH, 0)
         Finally
-            g_DSOMode = False
+            g_DSOMode = Mode.IdleMode
         End Try
     End Sub
 
@@ -401,7 +400,7 @@ Partial Public Class frmGDS
     End Function
 
     Private Function ShowSci(ByVal strSci As String) As String
-        Dim i As Double, value1 As Integer
+        Dim dMantissa As Double, iExp As Integer
         Dim pos As Integer
         Dim ret As String
         Dim strTemp As String = strSci.ToUpper
@@ -409,45 +408,45 @@ Partial Public Class frmGDS
         ' mantissa is scaled into an engineering prefix, e.g. "2.5E-4" gives 2.5 × 100 = "250u".
         ' Exponents outside -10..2 return "".
         pos = strTemp.IndexOf("E")
-        i = CDbl(strTemp.Substring(0, pos))
-        value1 = CInt(strTemp.Substring(pos + 1, strSci.Length - pos - 1))
+        dMantissa = CDbl(strTemp.Substring(0, pos))
+        iExp = CInt(strTemp.Substring(pos + 1, strSci.Length - pos - 1))
         ret = ""
-        Select Case value1
+        Select Case iExp
             Case 2
-                i = i * 100
-                ret = i.ToString
+                dMantissa = dMantissa * 100
+                ret = dMantissa.ToString
             Case 1
-                i = i * 10
-                ret = i.ToString
+                dMantissa = dMantissa * 10
+                ret = dMantissa.ToString
             Case 0
-                ret = i.ToString
+                ret = dMantissa.ToString
             Case -1
-                i = i * 100
-                ret = i.ToString + "m"
+                dMantissa = dMantissa * 100
+                ret = dMantissa.ToString + "m"
             Case -2
-                i = i * 10
-                ret = i.ToString + "m"
+                dMantissa = dMantissa * 10
+                ret = dMantissa.ToString + "m"
             Case -3
-                ret = i.ToString + "m"
+                ret = dMantissa.ToString + "m"
             Case -4
-                i = i * 100
-                ret = i.ToString + "u"
+                dMantissa = dMantissa * 100
+                ret = dMantissa.ToString + "u"
             Case -5
-                i = i * 10
-                ret = i.ToString + "u"
+                dMantissa = dMantissa * 10
+                ret = dMantissa.ToString + "u"
             Case -6
-                ret = i.ToString + "u"
+                ret = dMantissa.ToString + "u"
             Case -7
-                i = i * 100
-                ret = i.ToString + "n"
+                dMantissa = dMantissa * 100
+                ret = dMantissa.ToString + "n"
             Case -8
-                i = i * 10
-                ret = i.ToString + "n"
+                dMantissa = dMantissa * 10
+                ret = dMantissa.ToString + "n"
             Case -9
-                ret = i.ToString + "n"
+                ret = dMantissa.ToString + "n"
             Case -10
-                i = i / 10
-                ret = i.ToString + "n"
+                dMantissa = dMantissa / 10
+                ret = dMantissa.ToString + "n"
         End Select
         Return ret
     End Function
@@ -489,13 +488,13 @@ Partial Public Class frmGDS
         ' sampling period of 1e-6 give 2000 × 1e-6 / 5 = 4e-4, shown through PutD.
         Dim iLen As Double = g_TraceCollection.Item(g_iSelectPlot + 1).ReadStatusInfo("Memory Length") / 2
         Dim dblPeriod As Double
-        Dim dblFreq As Double
+        Dim dblSamplePeriod As Double
         Dim dblTime As Double
         Dim pos As Double
         'Fix Time Error, if it is not W=4000
         If iLen > 0 Then
-            dblFreq = g_TraceCollection.Item(g_iSelectPlot + 1).ReadStatusInfo("Sampling Period")
-            dblTime = iLen * dblFreq
+            dblSamplePeriod = g_TraceCollection.Item(g_iSelectPlot + 1).ReadStatusInfo("Sampling Period")
+            dblTime = iLen * dblSamplePeriod
             dblPeriod = dblTime / 5
 
             lsvStatus.Items(index).SubItems.Add(Me.PutD(dblPeriod) & "S")
@@ -530,47 +529,47 @@ Partial Public Class frmGDS
             ' Zoom is disabled for 250 and 500 points.
             Select Case iDataLen
                 Case 250
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(0)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_250)
                     g_PlotXRange(iIndex) = XRange.X_250
                     lblRight.Text = "250"
                     pbRoomIn.Enabled = False
                 Case 500
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(1)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_500)
                     g_PlotXRange(iIndex) = XRange.X_500
                     lblRight.Text = "500"
                     pbRoomIn.Enabled = False
                 Case 1250
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(3)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_1250)
                     g_PlotXRange(iIndex) = XRange.X_1250
                     lblRight.Text = "1250"
                     pbRoomIn.Enabled = True
                 Case 2500
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(4)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_2500)
                     g_PlotXRange(iIndex) = XRange.X_2500
                     lblRight.Text = "2500"
                     pbRoomIn.Enabled = True
                 Case 4000 'Default display 
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(5)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_4000)
                     g_PlotXRange(iIndex) = XRange.X_4000
                     lblRight.Text = "4000"
                     pbRoomIn.Enabled = True
                 Case 5000
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(6)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_5000)
                     g_PlotXRange(iIndex) = XRange.X_5000
                     lblRight.Text = "5000"
                     pbRoomIn.Enabled = True
                 Case 6250
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(7)
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_6250)
                     g_PlotXRange(iIndex) = XRange.X_6250
                     lblRight.Text = "6250"
                     pbRoomIn.Enabled = True
                 Case 12500
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(9) 'X_12500
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_12500) 'X_12500
                     g_PlotXRange(iIndex) = XRange.X_12500
                     lblRight.Text = "12500"
                     pbRoomIn.Enabled = True
                 Case 25000
-                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(10) 'X_25000
+                    waveDSO.Plots.Item(iIndex).XAxis = waveDSO.XAxes.Item(XRange.X_25000) 'X_25000
                     g_PlotXRange(iIndex) = XRange.X_25000
                     lblRight.Text = "25000"
                     pbRoomIn.Enabled = True
@@ -612,7 +611,7 @@ Partial Public Class frmGDS
             waveDSO.Plots.Item(10).Visible = False
             waveDSO.Plots.Item(g_iSelectPlot).Visible = True
             lblLeft.Text = "0"
-            lblRight.Text = CType(CType(waveDSO.Plots.Item(g_iSelectPlot), NationalInstruments.UI.XYPlot).XAxis, NationalInstruments.UI.XAxis).Range.Maximum
+            lblRight.Text = waveDSO.Plots.Item(g_iSelectPlot).XAxis.Range.Maximum
             g_bRoom = False
         End If
     End Sub
