@@ -457,10 +457,10 @@ Public Class CDSO
     End Function
 
     Private Function getPID(ByVal VID As String, ByVal strSerialNo As String) As Boolean
-        Dim regMou As RegistryKey = Registry.LocalMachine
+        Dim regMachine As RegistryKey = Registry.LocalMachine
         Dim reg As RegistryKey
 
-        Dim bConProt As Boolean = False
+        Dim bHasControl As Boolean = False
 
         Dim keyNames() As String
         Dim key1 As RegistryKey
@@ -475,7 +475,7 @@ Public Class CDSO
         ' The result is True only when a subkey named after the serial number has a "Control"
         ' subkey. A missing key throws inside the Try, giving False.
         Try
-            reg = regMou.OpenSubKey(VID)
+            reg = regMachine.OpenSubKey(VID)
             keyNames = reg.GetSubKeyNames
 
             For Each strKey1 In keyNames
@@ -485,7 +485,7 @@ Public Class CDSO
 
                     For Each strKey2 In keyNames
                         If strKey2 = "Control" Then
-                            bConProt = True
+                            bHasControl = True
                         End If
                     Next
                     key1.Close()
@@ -497,15 +497,15 @@ Public Class CDSO
         Finally
         End Try
 
-        Return bConProt
+        Return bHasControl
 
     End Function
 
     Private Function getPort(ByVal VID As String) As ArrayList
-        Dim regMou As RegistryKey = Registry.LocalMachine
+        Dim regMachine As RegistryKey = Registry.LocalMachine
         Dim reg As RegistryKey
 
-        Dim bConProt As Boolean
+        Dim bHasControl As Boolean
         Dim arlPort As New ArrayList
         Dim keyNames() As String
         Dim key1 As RegistryKey
@@ -515,8 +515,8 @@ Public Class CDSO
         Dim strPort As String
 
         Try
-            bConProt = False
-            reg = regMou.OpenSubKey(VID)
+            bHasControl = False
+            reg = regMachine.OpenSubKey(VID)
             keyNames = reg.GetSubKeyNames
 
             ' keyNames is reassigned inside the loop, but For Each keeps enumerating the array it
@@ -527,11 +527,11 @@ Public Class CDSO
 
                 For Each strKey2 In keyNames
                     If strKey2 = "Control" Then
-                        bConProt = True
+                        bHasControl = True
                     End If
                 Next
 
-                If bConProt Then
+                If bHasControl Then
                     For Each strKey2 In keyNames
                         If strKey2 = "Device Parameters" Then
                             key2 = key1.OpenSubKey(strKey2)
@@ -543,7 +543,7 @@ Public Class CDSO
                             Exit For
                         End If
                     Next
-                    bConProt = False
+                    bHasControl = False
                 End If
             Next
 
