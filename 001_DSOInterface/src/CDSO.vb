@@ -415,10 +415,10 @@ Public Class CDSO
             End If
 
             moRS232.ReadTimeout = 1000
-            Dim mstrCmd As String = "*IDN?"
+            Dim strCmd As String = "*IDN?"
 
-            mstrCmd = mstrCmd & ControlChars.Lf
-            moRS232.Write(mstrCmd)
+            strCmd = strCmd & ControlChars.Lf
+            moRS232.Write(strCmd)
 
             Do
                 iRead = moRS232.Read(1)
@@ -1526,7 +1526,7 @@ Public Class CDSO
     Public Function ReadLongData(ByVal sCH As String, ByRef dData() As Double) As Integer
         Dim byteRead(4000000) As Byte
         Dim byteTmp(4000) As Byte
-        Dim header, tmp As String
+        Dim header, cmd As String
         Dim stm As String = ""
         Dim Res As Single
 
@@ -1538,11 +1538,11 @@ Public Class CDSO
 
             ' The read buffer is set to 40,000,000 bytes before the long memory query is sent.
             moRS232.ReadBufferSize = 40 * 1000 * 1000
-            tmp = ""
+            cmd = ""
 
             ' No "?" is appended. The reply uses the same "#" length header as Read2KData.
-            tmp = ":ACQ" & sCH & ":LMEM"
-            SendCmd(tmp, False)
+            cmd = ":ACQ" & sCH & ":LMEM"
+            SendCmd(cmd, False)
             '2003/6/26
             Len2 = moRS232.BytesToRead
             '2003/6/26
