@@ -1584,22 +1584,22 @@ Public Class CDSO
                 Return 0
             End If
             Len1 = 0
-            Dim b As Boolean = False
-            Dim k1 As Integer = 0
+            Dim bStarted As Boolean = False
+            Dim iByte As Integer = 0
             ' Each pass takes whatever is buffered, then sleeps 100 ms. The loop ends when all
             ' bytes have arrived, or when a pass finds nothing after data had started, so a pause
             ' longer than one poll ends the read.
             Do
-                k1 = moRS232.BytesToRead
+                iByte = moRS232.BytesToRead
 
-                If k1 > 0 Then
-                    b = True
-                    moRS232.Read(k1)
+                If iByte > 0 Then
+                    bStarted = True
+                    moRS232.Read(iByte)
                     byteTmp = moRS232.InputStream
-                    For i = 0 To k1 - 1
+                    For i = 0 To iByte - 1
                         byteRead(Len1 + i) = byteTmp(i)
                     Next
-                    Len1 = Len1 + k1
+                    Len1 = Len1 + iByte
                     moRS232.ClearInputBuffer()
                     ' Progress is a percentage. Example: 1,000,000 of 4,000,000 bytes gives 25.
                     RaiseEvent ReadDataEvent(Len1 * 100 / m_iDataLen, sCH)
@@ -1609,7 +1609,7 @@ Public Class CDSO
 
                 If Len1 = m_iDataLen Then Exit Do
 
-                If k1 = 0 And b = True Then Exit Do
+                If iByte = 0 And bStarted = True Then Exit Do
 
             Loop
             '2005.1.26
