@@ -1792,7 +1792,7 @@ Public Class CDSO
     Public Function Read1KImg() As Bitmap
         Dim bmp As Bitmap
 
-        Dim tmp(38400) As Byte
+        Dim img(38400) As Byte
         Dim byteRead(160) As Byte
         Dim byteRe(118) As Byte
         Dim mS As New MemoryStream()
@@ -1827,16 +1827,16 @@ Public Class CDSO
 
             ' FI 1kA initially send extra data, the length is 160
 
-            For Len1 As Integer = 1 To 240
+            For iRow As Integer = 1 To 240
 
-                ' Rows are 160 bytes each, and row Len1 is stored at (240 - Len1) * 160. The first
-                ' row received therefore ends up last. Example: Len1 = 1 fills bytes 38240 to
+                ' Rows are 160 bytes each, and row iRow is stored at (240 - iRow) * 160. The first
+                ' row received therefore ends up last. Example: iRow = 1 fills bytes 38240 to
                 ' 38399.
-                If Len1 <= 234 Then moRS232.Read(160)
+                If iRow <= 234 Then moRS232.Read(160)
                 byteRead = moRS232.InputStream
 
                 For j = 0 To 159
-                    tmp((240 - Len1) * 160 + j) = byteRead(j)
+                    img((240 - iRow) * 160 + j) = byteRead(j)
                 Next
 
             Next
@@ -1848,7 +1848,7 @@ Public Class CDSO
 
         ' The 38400 pixel bytes (240 rows of 160) follow the 118-byte header.
         mS.Seek(118, SeekOrigin.Begin)
-        mS.Write(tmp, 0, 38400)
+        mS.Write(img, 0, 38400)
 
         bmp = New Bitmap(mS)
         mS = Nothing
