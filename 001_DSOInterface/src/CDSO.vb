@@ -1860,14 +1860,14 @@ Public Class CDSO
         Dim bmp As Bitmap
 
         Dim img(81920) As Byte
-        Dim tmp(62016) As Byte
+        Dim byteCur(62016) As Byte
         Dim byteTmp(16384) As Byte
         Dim byteRead(256) As Byte
-        Dim oneRow(15504) As Byte
-        Dim zeroRow(15504) As Byte
+        Dim byteOverlay1(15504) As Byte
+        Dim byteOverlay2(15504) As Byte
         Dim color1 As Byte
 
-        Dim lenHead, Len1, t1, t2, t3 As Integer
+        Dim lenHead, iBlock, t1, t2, t3 As Integer
 
         t1 = CInt(Now.Millisecond.ToString())
         t2 = t1
@@ -1914,7 +1914,7 @@ Public Class CDSO
             Loop Until sRead1 = "#6112928"
         End If
         ' Five blocks of 16384 bytes fill img rows 0 to 319, 64 rows of 256 bytes per block.
-        For Len1 = 1 To 5
+        For iBlock = 1 To 5
 
             Rec = 0
             ' This wait has no limit of its own. A block that needed more than ten 10 ms sleeps is
@@ -1931,13 +1931,13 @@ Public Class CDSO
             moRS232.Read(16384)
             byteTmp = moRS232.InputStream
 
-            If Len1 = 1 Then
+            If iBlock = 1 Then
                 lenHead = byteTmp(128)
             End If
 
             For i = 0 To 63
                 For j = 0 To 255
-                    img(((Len1 - 1) * 64 + i) * 256 + j) = byteTmp(i * 256 + j)
+                    img(((iBlock - 1) * 64 + i) * 256 + j) = byteTmp(i * 256 + j)
                 Next
             Next
 
@@ -1960,13 +1960,13 @@ Public Class CDSO
         ' The sixth block holds the first overlay (15504 bytes) followed by the first 880 bytes of
         ' the second.
         For i = 0 To 15503
-            oneRow(i) = byteTmp(i)
+            byteOverlay1(i) = byteTmp(i)
 
         Next
 
         For i = 0 To 879
 
-            zeroRow(i) = byteTmp(15504 + i)
+            byteOverlay2(i) = byteTmp(15504 + i)
         Next
 
         ' The rest of the second overlay is whatever is still buffered, capped at 15505 - 880 =
@@ -1974,14 +1974,14 @@ Public Class CDSO
         Len2 = moRS232.BytesToRead
         moRS232.Read(Len2)
         byteTmp = moRS232.InputStream
-        For i = 0 To Min(Len2, zeroRow.Length - 880) - 1
-            zeroRow(880 + i) = byteTmp(i)
+        For i = 0 To Min(Len2, byteOverlay2.Length - 880) - 1
+            byteOverlay2(880 + i) = byteTmp(i)
 
         Next
 
         ' The first overlay is decoded with color indexes 14, 8 and 4. Code 0 leaves the screen
         ' pixel as it was read.
-        SetCur(oneRow, tmp, 14, 8, 4)
+        SetCur(byteOverlay1, byteCur, 14, 8, 4)
 
         For j = 0 To 319
             For i = 0 To 255
@@ -1989,7 +1989,7 @@ Public Class CDSO
                 ' transposed: overlay row i - 8 lands in img column i, and overlay column j - 10
                 ' lands in img row j.
                 If (i < 212 And i >= 8) And (j < 311 And j >= 10) Then
-                    color1 = tmp((i - 8) * 304 + j - 10)
+                    color1 = byteCur((i - 8) * 304 + j - 10)
 
                     If color1 <> &H0 Then
                         img(j * 256 + i) = color1
@@ -2001,12 +2001,12 @@ Public Class CDSO
 
         ' The second overlay uses color indexes 2, 12 and 6 and is drawn over the first wherever
         ' it is nonzero.
-        SetCur(zeroRow, tmp, 2, 12, 6)
+        SetCur(byteOverlay2, byteCur, 2, 12, 6)
 
         For j = 0 To 319
             For i = 0 To 255
                 If (i < 212 And i >= 8) And (j < 311 And j >= 10) Then
-                    color1 = tmp((i - 8) * 304 + j - 10)
+                    color1 = byteCur((i - 8) * 304 + j - 10)
 
                     If color1 <> &H0 Then
                         img(j * 256 + i) = color1
