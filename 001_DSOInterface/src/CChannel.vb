@@ -25,7 +25,7 @@ Public Class CChannel
             ' as the sample count.
             Dim DataArr(25000) As Double
             Dim p As Integer
-            Dim sLen As Integer
+            Dim iLen As Integer
             mWave.channel = CStr(m_index)
             mWave.triglevel = m_dso.trigger.level
             mWave.verticalposition = Me.offset
@@ -37,23 +37,23 @@ Public Class CChannel
             ' Local time of the read, year first, 24-hour clock.
             mWave.gettimestamp = System.String.Format("{0:yyyy/MM/dd HH:mm:ss}", Now)
 
-            ' Model picks the read routine; if neither check matches, sLen stays 0, no samples are
+            ' Model picks the read routine; if neither check matches, iLen stays 0, no samples are
             ' copied and length becomes 0.
             If m_dso.IsDSO1K() Then
                 mWave.dsotype = "DSO 1000"
-                sLen = m_dso.Read1KData(CStr(m_index), DataArr)
+                iLen = m_dso.Read1KData(CStr(m_index), DataArr)
             ElseIf m_dso.IsDSO2K() Then
                 mWave.dsotype = "DSO 2000"
-                sLen = m_dso.Read2KData(CStr(m_index), DataArr)
+                iLen = m_dso.Read2KData(CStr(m_index), DataArr)
             End If
 
-            ' Only the first sLen entries are written, so length, set below, tells callers how
+            ' Only the first iLen entries are written, so length, set below, tells callers how
             ' many entries belong to this read.
-            For p = 0 To sLen - 1
+            For p = 0 To iLen - 1
                 mWave.data(p) = DataArr(p)
             Next
             mWave.resolution = m_dso.resolution
-            mWave.length = sLen
+            mWave.length = iLen
             ' Returns the shared instance, so a later read overwrites what an earlier caller still
             ' holds.
             memory = mWave
@@ -351,16 +351,16 @@ Public Class CChannel
             ' Same sample read as memory, without the settings.
             Dim DataArr(25000) As Double
             Dim p As Integer
-            Dim sLen As Integer
+            Dim iLen As Integer
             If m_dso.IsDSO1K() Then
-                sLen = m_dso.Read1KData(CStr(m_index), DataArr)
+                iLen = m_dso.Read1KData(CStr(m_index), DataArr)
             ElseIf m_dso.IsDSO2K() Then
-                sLen = m_dso.Read2KData(CStr(m_index), DataArr)
+                iLen = m_dso.Read2KData(CStr(m_index), DataArr)
             End If
             ' Each sample is followed by a comma, so two samples give "a,b," and no samples give
             ' an empty result.
             datastring = ""
-            For p = 0 To sLen - 1
+            For p = 0 To iLen - 1
                 datastring = datastring + DataArr(p).ToString + ","
             Next
 
