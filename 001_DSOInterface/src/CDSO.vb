@@ -1140,7 +1140,7 @@ Public Class CDSO
             End If
             ' Position in screen units, 25 per division. An offset of 2 divisions (dPosi = 2 *
             ' dScale) gives (4 + 2) * 25 - 100 = 50, and a zero offset gives 0.
-            iPos = CInt((4 + (dPosi) / CDbl(dScale)) * 25) - 100
+            iPos = CInt((4 + (dPosi) / dScale) * 25) - 100
             '2003.9.15
             m_iDataPos = iPos
 
@@ -1869,7 +1869,7 @@ Public Class CDSO
 
         Dim lenHead, iBlock, t1, t2, t3 As Integer
 
-        t1 = CInt(Now.Millisecond.ToString())
+        t1 = Now.Millisecond
         t2 = t1
         Dim mS As New MemoryStream()
         mS.Seek(0, SeekOrigin.Begin)
@@ -2142,13 +2142,13 @@ Public Class CDSO
                 tmp = byteRead(j * 304 + i)
 
                 b0 = tmp
-                b1_ = CInt((b0 Mod 4))
+                b1_ = b0 Mod 4
                 b0 = CInt(((b0 - b1_) / 4))
 
-                b2_ = CInt((b0 Mod 4))
+                b2_ = b0 Mod 4
                 b0 = CInt(((b0 - b2_) / 4))
 
-                b3_ = CInt((b0 Mod 4))
+                b3_ = b0 Mod 4
                 bCase = CInt(((b0 - b3_) / 4))
 
                 row = 50 - j
