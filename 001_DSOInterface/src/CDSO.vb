@@ -812,7 +812,6 @@ Public Class CDSO
             Write(cmd)
 
             If bQuery Then
-                Dim strReadString As String = ""
                 ' ReadString closes the port after each reply, so the next Write reopens it.
                 ReadString()
 
@@ -989,7 +988,6 @@ Public Class CDSO
 
     '2003.9.8
     Public Function SetProperty(ByVal index As String, ByVal value As String) As Boolean
-        Dim result As Boolean
         Try
             If manufacture = "" Then
                 DSOInfo(name)
@@ -997,8 +995,7 @@ Public Class CDSO
             End If
             Dim c As CCommand
             c = m_cmdList.Item(index)
-            result = c.SetProperty(value)
-            Return result
+            Return c.SetProperty(value)
         Catch ex As Exception
             Return False
         End Try
@@ -1166,9 +1163,7 @@ Public Class CDSO
 
 
     Public Function Read1KData(ByVal sCH As String, ByRef dData() As Double) As Integer
-        Dim iOut As Integer
-        iOut = Read2KData(sCH, dData)
-        Return iOut
+        Return Read2KData(sCH, dData)
     End Function
 
     Public Function Read3KData(ByVal sCH As String, ByRef dData() As Double) As Integer
@@ -1661,13 +1656,11 @@ Public Class CDSO
     ''' Converts the first two characters to a byte value. Example: "3f" gives 3 * 16 + 15 = 63.
     ''' </summary>
     Private Function GetHexFromString(ByVal sColor As String) As Integer
-        Dim iOut As Integer
         Dim sTmp As String
         sTmp = sColor.Substring(0, 1)
         Dim sTmp2 As String = sColor.Substring(1, 1)
 
-        iOut = StringToInt(sTmp) * 16 + StringToInt(sTmp2)
-        Return iOut
+        Return StringToInt(sTmp) * 16 + StringToInt(sTmp2)
 
     End Function
 
