@@ -1692,7 +1692,7 @@ Public Class CDSO
     Public Function Read3KImg() As Bitmap
         Dim bmp As Bitmap
 
-        Dim tmp(2) As Byte
+        Dim bytePixel(2) As Byte
         Dim byteRead(66) As Byte
 
         Dim iByte As Integer
@@ -1758,10 +1758,10 @@ Public Class CDSO
             For i As Integer = 1 To iByte
 
                 Len1 = tBinary.ReadInt16
-                tmp = tBinary.ReadBytes(2)
+                bytePixel = tBinary.ReadBytes(2)
 
                 For k = 1 To Len1
-                    mSf.Write(tmp, 0, 2)
+                    mSf.Write(bytePixel, 0, 2)
                 Next
 
             Next
