@@ -2122,7 +2122,6 @@ Public Class CDSO
     ''' gives b3, b2, b1 and 0 in rows row*4+0 to row*4+3.
     ''' </summary>
     Private Sub SetCur(ByRef byteRead() As Byte, ByRef byteCur() As Byte, ByVal b1 As Byte, ByVal b2 As Byte, ByVal b3 As Byte)
-        Dim tmp As Byte
         Dim b0, bCase As Integer
         Dim b1_, b2_, b3_ As Integer
 
@@ -2132,9 +2131,8 @@ Public Class CDSO
         For j As Integer = 0 To 50
             For i As Integer = 0 To 303
 
-                tmp = byteRead(j * 304 + i)
+                b0 = byteRead(j * 304 + i)
 
-                b0 = tmp
                 b1_ = b0 Mod 4
                 b0 = CInt(((b0 - b1_) / 4))
 
