@@ -1467,12 +1467,11 @@ Public Class CDSO
     ''' buffer rather than the 25001-entry local.
     ''' </summary>
     Public Function ReadTraceData(ByVal sCH As String) As Double()
-        Dim iOut As Integer
         Dim dData(25000) As Double
         If IsDSO1K() Then
-            iOut = Read1KData(sCH, dData)
+            Read1KData(sCH, dData)
         Else
-            iOut = Read2KData(sCH, dData)
+            Read2KData(sCH, dData)
         End If
         Return dData
     End Function
