@@ -415,10 +415,10 @@ Public Class CDSO
             End If
 
             moRS232.ReadTimeout = 1000
-            Dim mstrCmd As String = "*IDN?"
+            Dim strCmd As String = "*IDN?"
 
-            mstrCmd = mstrCmd & ControlChars.Lf
-            moRS232.Write(mstrCmd)
+            strCmd = strCmd & ControlChars.Lf
+            moRS232.Write(strCmd)
 
             Do
                 iRead = moRS232.Read(1)
@@ -457,10 +457,10 @@ Public Class CDSO
     End Function
 
     Private Function getPID(ByVal VID As String, ByVal strSerialNo As String) As Boolean
-        Dim regMou As RegistryKey = Registry.LocalMachine
+        Dim regMachine As RegistryKey = Registry.LocalMachine
         Dim reg As RegistryKey
 
-        Dim bConProt As Boolean = False
+        Dim bHasControl As Boolean = False
 
         Dim keyNames() As String
         Dim key1 As RegistryKey
@@ -475,7 +475,7 @@ Public Class CDSO
         ' The result is True only when a subkey named after the serial number has a "Control"
         ' subkey. A missing key throws inside the Try, giving False.
         Try
-            reg = regMou.OpenSubKey(VID)
+            reg = regMachine.OpenSubKey(VID)
             keyNames = reg.GetSubKeyNames
 
             For Each strKey1 In keyNames
@@ -485,7 +485,7 @@ Public Class CDSO
 
                     For Each strKey2 In keyNames
                         If strKey2 = "Control" Then
-                            bConProt = True
+                            bHasControl = True
                         End If
                     Next
                     key1.Close()
@@ -497,15 +497,15 @@ Public Class CDSO
         Finally
         End Try
 
-        Return bConProt
+        Return bHasControl
 
     End Function
 
     Private Function getPort(ByVal VID As String) As ArrayList
-        Dim regMou As RegistryKey = Registry.LocalMachine
+        Dim regMachine As RegistryKey = Registry.LocalMachine
         Dim reg As RegistryKey
 
-        Dim bConProt As Boolean
+        Dim bHasControl As Boolean
         Dim arlPort As New ArrayList
         Dim keyNames() As String
         Dim key1 As RegistryKey
@@ -515,8 +515,8 @@ Public Class CDSO
         Dim strPort As String
 
         Try
-            bConProt = False
-            reg = regMou.OpenSubKey(VID)
+            bHasControl = False
+            reg = regMachine.OpenSubKey(VID)
             keyNames = reg.GetSubKeyNames
 
             ' keyNames is reassigned inside the loop, but For Each keeps enumerating the array it
@@ -527,11 +527,11 @@ Public Class CDSO
 
                 For Each strKey2 In keyNames
                     If strKey2 = "Control" Then
-                        bConProt = True
+                        bHasControl = True
                     End If
                 Next
 
-                If bConProt Then
+                If bHasControl Then
                     For Each strKey2 In keyNames
                         If strKey2 = "Device Parameters" Then
                             key2 = key1.OpenSubKey(strKey2)
@@ -543,7 +543,7 @@ Public Class CDSO
                             Exit For
                         End If
                     Next
-                    bConProt = False
+                    bHasControl = False
                 End If
             Next
 
@@ -812,7 +812,6 @@ Public Class CDSO
             Write(cmd)
 
             If bQuery Then
-                Dim strReadString As String = ""
                 ' ReadString closes the port after each reply, so the next Write reopens it.
                 ReadString()
 
@@ -989,7 +988,6 @@ Public Class CDSO
 
     '2003.9.8
     Public Function SetProperty(ByVal index As String, ByVal value As String) As Boolean
-        Dim result As Boolean
         Try
             If manufacture = "" Then
                 DSOInfo(name)
@@ -997,8 +995,7 @@ Public Class CDSO
             End If
             Dim c As CCommand
             c = m_cmdList.Item(index)
-            result = c.SetProperty(value)
-            Return result
+            Return c.SetProperty(value)
         Catch ex As Exception
             Return False
         End Try
@@ -1140,7 +1137,7 @@ Public Class CDSO
             End If
             ' Position in screen units, 25 per division. An offset of 2 divisions (dPosi = 2 *
             ' dScale) gives (4 + 2) * 25 - 100 = 50, and a zero offset gives 0.
-            iPos = CInt((4 + (dPosi) / CDbl(dScale)) * 25) - 100
+            iPos = CInt((4 + (dPosi) / dScale) * 25) - 100
             '2003.9.15
             m_iDataPos = iPos
 
@@ -1166,9 +1163,7 @@ Public Class CDSO
 
 
     Public Function Read1KData(ByVal sCH As String, ByRef dData() As Double) As Integer
-        Dim iOut As Integer
-        iOut = Read2KData(sCH, dData)
-        Return iOut
+        Return Read2KData(sCH, dData)
     End Function
 
     Public Function Read3KData(ByVal sCH As String, ByRef dData() As Double) As Integer
@@ -1472,12 +1467,11 @@ Public Class CDSO
     ''' buffer rather than the 25001-entry local.
     ''' </summary>
     Public Function ReadTraceData(ByVal sCH As String) As Double()
-        Dim iOut As Integer
         Dim dData(25000) As Double
         If IsDSO1K() Then
-            iOut = Read1KData(sCH, dData)
+            Read1KData(sCH, dData)
         Else
-            iOut = Read2KData(sCH, dData)
+            Read2KData(sCH, dData)
         End If
         Return dData
     End Function
@@ -1526,7 +1520,7 @@ Public Class CDSO
     Public Function ReadLongData(ByVal sCH As String, ByRef dData() As Double) As Integer
         Dim byteRead(4000000) As Byte
         Dim byteTmp(4000) As Byte
-        Dim header, tmp As String
+        Dim header, cmd As String
         Dim stm As String = ""
         Dim Res As Single
 
@@ -1538,11 +1532,11 @@ Public Class CDSO
 
             ' The read buffer is set to 40,000,000 bytes before the long memory query is sent.
             moRS232.ReadBufferSize = 40 * 1000 * 1000
-            tmp = ""
+            cmd = ""
 
             ' No "?" is appended. The reply uses the same "#" length header as Read2KData.
-            tmp = ":ACQ" & sCH & ":LMEM"
-            SendCmd(tmp, False)
+            cmd = ":ACQ" & sCH & ":LMEM"
+            SendCmd(cmd, False)
             '2003/6/26
             Len2 = moRS232.BytesToRead
             '2003/6/26
@@ -1584,22 +1578,22 @@ Public Class CDSO
                 Return 0
             End If
             Len1 = 0
-            Dim b As Boolean = False
-            Dim k1 As Integer = 0
+            Dim bStarted As Boolean = False
+            Dim iByte As Integer = 0
             ' Each pass takes whatever is buffered, then sleeps 100 ms. The loop ends when all
             ' bytes have arrived, or when a pass finds nothing after data had started, so a pause
             ' longer than one poll ends the read.
             Do
-                k1 = moRS232.BytesToRead
+                iByte = moRS232.BytesToRead
 
-                If k1 > 0 Then
-                    b = True
-                    moRS232.Read(k1)
+                If iByte > 0 Then
+                    bStarted = True
+                    moRS232.Read(iByte)
                     byteTmp = moRS232.InputStream
-                    For i = 0 To k1 - 1
+                    For i = 0 To iByte - 1
                         byteRead(Len1 + i) = byteTmp(i)
                     Next
-                    Len1 = Len1 + k1
+                    Len1 = Len1 + iByte
                     moRS232.ClearInputBuffer()
                     ' Progress is a percentage. Example: 1,000,000 of 4,000,000 bytes gives 25.
                     RaiseEvent ReadDataEvent(Len1 * 100 / m_iDataLen, sCH)
@@ -1609,7 +1603,7 @@ Public Class CDSO
 
                 If Len1 = m_iDataLen Then Exit Do
 
-                If k1 = 0 And b = True Then Exit Do
+                If iByte = 0 And bStarted = True Then Exit Do
 
             Loop
             '2005.1.26
@@ -1661,13 +1655,11 @@ Public Class CDSO
     ''' Converts the first two characters to a byte value. Example: "3f" gives 3 * 16 + 15 = 63.
     ''' </summary>
     Private Function GetHexFromString(ByVal sColor As String) As Integer
-        Dim iOut As Integer
         Dim sTmp As String
         sTmp = sColor.Substring(0, 1)
         Dim sTmp2 As String = sColor.Substring(1, 1)
 
-        iOut = StringToInt(sTmp) * 16 + StringToInt(sTmp2)
-        Return iOut
+        Return StringToInt(sTmp) * 16 + StringToInt(sTmp2)
 
     End Function
 
@@ -1699,7 +1691,7 @@ Public Class CDSO
     Public Function Read3KImg() As Bitmap
         Dim bmp As Bitmap
 
-        Dim tmp(2) As Byte
+        Dim bytePixel(2) As Byte
         Dim byteRead(66) As Byte
 
         Dim iByte As Integer
@@ -1765,10 +1757,10 @@ Public Class CDSO
             For i As Integer = 1 To iByte
 
                 Len1 = tBinary.ReadInt16
-                tmp = tBinary.ReadBytes(2)
+                bytePixel = tBinary.ReadBytes(2)
 
                 For k = 1 To Len1
-                    mSf.Write(tmp, 0, 2)
+                    mSf.Write(bytePixel, 0, 2)
                 Next
 
             Next
@@ -1792,7 +1784,7 @@ Public Class CDSO
     Public Function Read1KImg() As Bitmap
         Dim bmp As Bitmap
 
-        Dim tmp(38400) As Byte
+        Dim img(38400) As Byte
         Dim byteRead(160) As Byte
         Dim byteRe(118) As Byte
         Dim mS As New MemoryStream()
@@ -1827,16 +1819,16 @@ Public Class CDSO
 
             ' FI 1kA initially send extra data, the length is 160
 
-            For Len1 As Integer = 1 To 240
+            For iRow As Integer = 1 To 240
 
-                ' Rows are 160 bytes each, and row Len1 is stored at (240 - Len1) * 160. The first
-                ' row received therefore ends up last. Example: Len1 = 1 fills bytes 38240 to
+                ' Rows are 160 bytes each, and row iRow is stored at (240 - iRow) * 160. The first
+                ' row received therefore ends up last. Example: iRow = 1 fills bytes 38240 to
                 ' 38399.
-                If Len1 <= 234 Then moRS232.Read(160)
+                If iRow <= 234 Then moRS232.Read(160)
                 byteRead = moRS232.InputStream
 
                 For j = 0 To 159
-                    tmp((240 - Len1) * 160 + j) = byteRead(j)
+                    img((240 - iRow) * 160 + j) = byteRead(j)
                 Next
 
             Next
@@ -1848,7 +1840,7 @@ Public Class CDSO
 
         ' The 38400 pixel bytes (240 rows of 160) follow the 118-byte header.
         mS.Seek(118, SeekOrigin.Begin)
-        mS.Write(tmp, 0, 38400)
+        mS.Write(img, 0, 38400)
 
         bmp = New Bitmap(mS)
         mS = Nothing
@@ -1860,16 +1852,16 @@ Public Class CDSO
         Dim bmp As Bitmap
 
         Dim img(81920) As Byte
-        Dim tmp(62016) As Byte
+        Dim byteCur(62016) As Byte
         Dim byteTmp(16384) As Byte
         Dim byteRead(256) As Byte
-        Dim oneRow(15504) As Byte
-        Dim zeroRow(15504) As Byte
+        Dim byteOverlay1(15504) As Byte
+        Dim byteOverlay2(15504) As Byte
         Dim color1 As Byte
 
-        Dim lenHead, Len1, t1, t2, t3 As Integer
+        Dim lenHead, iBlock, t1, t2, t3 As Integer
 
-        t1 = CInt(Now.Millisecond.ToString())
+        t1 = Now.Millisecond
         t2 = t1
         Dim mS As New MemoryStream()
         mS.Seek(0, SeekOrigin.Begin)
@@ -1914,7 +1906,7 @@ Public Class CDSO
             Loop Until sRead1 = "#6112928"
         End If
         ' Five blocks of 16384 bytes fill img rows 0 to 319, 64 rows of 256 bytes per block.
-        For Len1 = 1 To 5
+        For iBlock = 1 To 5
 
             Rec = 0
             ' This wait has no limit of its own. A block that needed more than ten 10 ms sleeps is
@@ -1931,13 +1923,13 @@ Public Class CDSO
             moRS232.Read(16384)
             byteTmp = moRS232.InputStream
 
-            If Len1 = 1 Then
+            If iBlock = 1 Then
                 lenHead = byteTmp(128)
             End If
 
             For i = 0 To 63
                 For j = 0 To 255
-                    img(((Len1 - 1) * 64 + i) * 256 + j) = byteTmp(i * 256 + j)
+                    img(((iBlock - 1) * 64 + i) * 256 + j) = byteTmp(i * 256 + j)
                 Next
             Next
 
@@ -1960,13 +1952,13 @@ Public Class CDSO
         ' The sixth block holds the first overlay (15504 bytes) followed by the first 880 bytes of
         ' the second.
         For i = 0 To 15503
-            oneRow(i) = byteTmp(i)
+            byteOverlay1(i) = byteTmp(i)
 
         Next
 
         For i = 0 To 879
 
-            zeroRow(i) = byteTmp(15504 + i)
+            byteOverlay2(i) = byteTmp(15504 + i)
         Next
 
         ' The rest of the second overlay is whatever is still buffered, capped at 15505 - 880 =
@@ -1974,14 +1966,14 @@ Public Class CDSO
         Len2 = moRS232.BytesToRead
         moRS232.Read(Len2)
         byteTmp = moRS232.InputStream
-        For i = 0 To Min(Len2, zeroRow.Length - 880) - 1
-            zeroRow(880 + i) = byteTmp(i)
+        For i = 0 To Min(Len2, byteOverlay2.Length - 880) - 1
+            byteOverlay2(880 + i) = byteTmp(i)
 
         Next
 
         ' The first overlay is decoded with color indexes 14, 8 and 4. Code 0 leaves the screen
         ' pixel as it was read.
-        SetCur(oneRow, tmp, 14, 8, 4)
+        SetCur(byteOverlay1, byteCur, 14, 8, 4)
 
         For j = 0 To 319
             For i = 0 To 255
@@ -1989,7 +1981,7 @@ Public Class CDSO
                 ' transposed: overlay row i - 8 lands in img column i, and overlay column j - 10
                 ' lands in img row j.
                 If (i < 212 And i >= 8) And (j < 311 And j >= 10) Then
-                    color1 = tmp((i - 8) * 304 + j - 10)
+                    color1 = byteCur((i - 8) * 304 + j - 10)
 
                     If color1 <> &H0 Then
                         img(j * 256 + i) = color1
@@ -2001,12 +1993,12 @@ Public Class CDSO
 
         ' The second overlay uses color indexes 2, 12 and 6 and is drawn over the first wherever
         ' it is nonzero.
-        SetCur(zeroRow, tmp, 2, 12, 6)
+        SetCur(byteOverlay2, byteCur, 2, 12, 6)
 
         For j = 0 To 319
             For i = 0 To 255
                 If (i < 212 And i >= 8) And (j < 311 And j >= 10) Then
-                    color1 = tmp((i - 8) * 304 + j - 10)
+                    color1 = byteCur((i - 8) * 304 + j - 10)
 
                     If color1 <> &H0 Then
                         img(j * 256 + i) = color1
@@ -2129,7 +2121,6 @@ Public Class CDSO
     ''' gives b3, b2, b1 and 0 in rows row*4+0 to row*4+3.
     ''' </summary>
     Private Sub SetCur(ByRef byteRead() As Byte, ByRef byteCur() As Byte, ByVal b1 As Byte, ByVal b2 As Byte, ByVal b3 As Byte)
-        Dim tmp As Byte
         Dim b0, bCase As Integer
         Dim b1_, b2_, b3_ As Integer
 
@@ -2139,16 +2130,15 @@ Public Class CDSO
         For j As Integer = 0 To 50
             For i As Integer = 0 To 303
 
-                tmp = byteRead(j * 304 + i)
+                b0 = byteRead(j * 304 + i)
 
-                b0 = tmp
-                b1_ = CInt((b0 Mod 4))
+                b1_ = b0 Mod 4
                 b0 = CInt(((b0 - b1_) / 4))
 
-                b2_ = CInt((b0 Mod 4))
+                b2_ = b0 Mod 4
                 b0 = CInt(((b0 - b2_) / 4))
 
-                b3_ = CInt((b0 Mod 4))
+                b3_ = b0 Mod 4
                 bCase = CInt(((b0 - b3_) / 4))
 
                 row = 50 - j
