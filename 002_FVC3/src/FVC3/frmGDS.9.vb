@@ -141,19 +141,19 @@ Partial Public Class frmGDS
                 waveDSO.Plots(i).Tag = waveDSO.Plots(i + 1).Tag
                 waveDSO.Plots(i).PlotY(waveDSO.Plots(i + 1).GetYData())
                 waveDSO.Plots(i).LineColor = waveDSO.Plots(i + 1).LineColor
-                CType(waveDSO.YAxes(0).CustomDivisions(i + 1), NationalInstruments.UI.ScaleCustomDivision).Value = CType(waveDSO.YAxes(0).CustomDivisions(i + 2), NationalInstruments.UI.ScaleCustomDivision).Value
-                CType(waveDSO.YAxes(0).CustomDivisions(i + 1), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor = CType(waveDSO.YAxes(0).CustomDivisions(i + 2), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor
+                waveDSO.YAxes(0).CustomDivisions(i + 1).Value = waveDSO.YAxes(0).CustomDivisions(i + 2).Value
+                waveDSO.YAxes(0).CustomDivisions(i + 1).LabelForeColor = waveDSO.YAxes(0).CustomDivisions(i + 2).LabelForeColor
             Next
             ' After the loop i equals g_iDataCnt - 1, the now-empty last slot. It is hidden and
             ' takes the deleted trace's colour saved above, so the set of slot colours is kept
             ' rather than losing one.
             waveDSO.Plots(i).Visible = False
             waveDSO.Plots(i).LineColor = lColor
-            CType(waveDSO.YAxes(0).CustomDivisions(i + 1), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
-            CType(waveDSO.YAxes(0).CustomDivisions(i + 1), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor = lColor
+            waveDSO.YAxes(0).CustomDivisions(i + 1).LabelVisible = False
+            waveDSO.YAxes(0).CustomDivisions(i + 1).LabelForeColor = lColor
         Else
             waveDSO.Plots(g_iSelectPlot).Visible = False
-            CType(waveDSO.YAxes(0).CustomDivisions(g_iSelectPlot + 1), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
+            waveDSO.YAxes(0).CustomDivisions(g_iSelectPlot + 1).LabelVisible = False
         End If
 
         ' DeletePlot takes a 1-based index, so this hides the checkbox and button of the last
@@ -186,8 +186,8 @@ Partial Public Class frmGDS
             pbWaveUp.Visible = False
             pbWaveDown.Visible = False
             ' Divisions 12 and 13 are the off-scale position markers set by DrawButton.
-            CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
-            CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = False
+            waveDSO.YAxes(0).CustomDivisions(13).LabelVisible = False
+            waveDSO.YAxes(0).CustomDivisions(12).LabelVisible = False
         End If
     End Sub
 
@@ -248,15 +248,15 @@ Partial Public Class frmGDS
             If pos >= iTop Then
                 trackPlot.Visible = False
                 lblWavePos.Text = pos.ToString
-                CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).Value = 98
-                CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
-                CType(waveDSO.YAxes(0).CustomDivisions(13), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor = waveDSO.Plots(g_iSelectPlot).LineColor
+                waveDSO.YAxes(0).CustomDivisions(13).Value = 98
+                waveDSO.YAxes(0).CustomDivisions(13).LabelVisible = True
+                waveDSO.YAxes(0).CustomDivisions(13).LabelForeColor = waveDSO.Plots(g_iSelectPlot).LineColor
             ElseIf pos <= iDown Then
                 trackPlot.Visible = False
                 lblWavePos.Text = pos.ToString
-                CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).Value = -98
-                CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = True
-                CType(waveDSO.YAxes(0).CustomDivisions(12), NationalInstruments.UI.ScaleCustomDivision).LabelForeColor = waveDSO.Plots(g_iSelectPlot).LineColor
+                waveDSO.YAxes(0).CustomDivisions(12).Value = -98
+                waveDSO.YAxes(0).CustomDivisions(12).LabelVisible = True
+                waveDSO.YAxes(0).CustomDivisions(12).LabelForeColor = waveDSO.Plots(g_iSelectPlot).LineColor
             Else
                 ' Setting Value outside the track bar's Minimum..Maximum throws; the catch below
                 ' then shows the message and the remaining steps are skipped.
@@ -427,37 +427,37 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Sub cb1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb1.CheckedChanged
         waveDSO.Plots(0).Visible = sender.Checked
-        CType(waveDSO.YAxes(0).CustomDivisions(1), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = sender.Checked
+        waveDSO.YAxes(0).CustomDivisions(1).LabelVisible = sender.Checked
     End Sub
 
     Private Sub cb2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb2.CheckedChanged
         waveDSO.Plots(1).Visible = sender.Checked
-        CType(waveDSO.YAxes(0).CustomDivisions(2), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = sender.Checked
+        waveDSO.YAxes(0).CustomDivisions(2).LabelVisible = sender.Checked
     End Sub
 
     Private Sub cb3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb3.CheckedChanged
         waveDSO.Plots(2).Visible = sender.Checked
-        CType(waveDSO.YAxes(0).CustomDivisions(3), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = sender.Checked
+        waveDSO.YAxes(0).CustomDivisions(3).LabelVisible = sender.Checked
     End Sub
 
     Private Sub cb4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb4.CheckedChanged
         waveDSO.Plots(3).Visible = sender.Checked
-        CType(waveDSO.YAxes(0).CustomDivisions(4), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = sender.Checked
+        waveDSO.YAxes(0).CustomDivisions(4).LabelVisible = sender.Checked
     End Sub
 
     Private Sub cb5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb5.CheckedChanged
         waveDSO.Plots(4).Visible = sender.Checked
-        CType(waveDSO.YAxes(0).CustomDivisions(5), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = sender.Checked
+        waveDSO.YAxes(0).CustomDivisions(5).LabelVisible = sender.Checked
     End Sub
 
     Private Sub cb6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb6.CheckedChanged
         waveDSO.Plots(5).Visible = sender.Checked
-        CType(waveDSO.YAxes(0).CustomDivisions(6), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = sender.Checked
+        waveDSO.YAxes(0).CustomDivisions(6).LabelVisible = sender.Checked
     End Sub
 
     Private Sub cb7_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb7.CheckedChanged
         waveDSO.Plots(6).Visible = sender.Checked
-        CType(waveDSO.YAxes(0).CustomDivisions(7), NationalInstruments.UI.ScaleCustomDivision).LabelVisible = sender.Checked
+        waveDSO.YAxes(0).CustomDivisions(7).LabelVisible = sender.Checked
     End Sub
 
 End Class
