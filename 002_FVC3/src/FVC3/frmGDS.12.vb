@@ -792,7 +792,7 @@ Partial Public Class frmGDS
         max = waveLongMemory.XAxes(0).Range.Maximum
         min = waveLongMemory.XAxes(0).Range.Minimum
 
-        waveLongMemory.InteractionModeDefault = CType(0, GraphDefaultInteractionMode)
+        waveLongMemory.InteractionModeDefault = GraphDefaultInteractionMode.ZoomXY
         Dim OldDelta As Double
 
         If waveLongMemory.Plots(0).Visible Then
@@ -823,14 +823,14 @@ Partial Public Class frmGDS
     End Sub
 
     Private Sub pbPan_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbPan.Click
-        waveLongMemory.InteractionModeDefault = CType(6, GraphDefaultInteractionMode)
+        waveLongMemory.InteractionModeDefault = GraphDefaultInteractionMode.PanY
 
         lblDelta.Visible = False
         lblDelta.Visible = False
     End Sub
 
     Private Sub pbZoom_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbZoom.Click
-        waveLongMemory.InteractionModeDefault = CType(1, GraphDefaultInteractionMode)
+        waveLongMemory.InteractionModeDefault = GraphDefaultInteractionMode.ZoomX
         lblDelta.Visible = False
         lblDelta.Visible = False
 
