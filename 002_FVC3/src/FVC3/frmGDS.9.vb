@@ -58,15 +58,15 @@ Partial Public Class frmGDS
 
     Private Sub MovePlotH(ByVal index As Integer, ByVal dir As Direction)
         Dim dataLen As Double
-        Dim dataLen2 As Double
+        Dim winLen As Double
         Dim sect As Double
         Dim result As Double
         dataLen = g_TraceCollection.Item(index + 1).DataLen
-        dataLen2 = g_TraceCollection.Item(index + 1).Right - g_TraceCollection.Item(index + 1).Left
+        winLen = g_TraceCollection.Item(index + 1).Right - g_TraceCollection.Item(index + 1).Left
         ' Each step is one tenth of the visible window, and the width is kept. Example: Left 1000
         ' and Right 3000 give width 2000 and step 200; left moves the window to 800..2800, right
         ' stops once Left reaches DataLen - 2000.
-        sect = dataLen2 / 10
+        sect = winLen / 10
         If dir = Direction.g_Left Then 'left
             result = g_TraceCollection.Item(index + 1).Left - sect
             If result < 0 Then
@@ -74,13 +74,13 @@ Partial Public Class frmGDS
             End If
         Else   'right
             result = g_TraceCollection.Item(index + 1).Left + sect
-            If result > dataLen - dataLen2 Then
-                result = dataLen - dataLen2
+            If result > dataLen - winLen Then
+                result = dataLen - winLen
             End If
         End If
-        ' result and dataLen2 are Doubles; with Option Strict Off they are rounded to Integer when
+        ' result and winLen are Doubles; with Option Strict Off they are rounded to Integer when
         ' passed, so a fractional step is rounded.
-        MovePlot2(index, result, dataLen2)
+        MovePlot2(index, result, winLen)
     End Sub
 
     Private Sub pbPlotLeft_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbPlotLeft.Click
