@@ -22,7 +22,7 @@ Partial Public Class frmGDS
     Private Sub imgVirtual_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles imgVirtual.MouseClick
         Dim sPart, sSuffix, BtnFuncID, sCmd As String
         Dim textArr As String()
-        Dim iTime As Integer
+        Dim iStep As Integer
         Dim x, y As Integer
         x = e.Location.X
         y = e.Location.Y
@@ -39,8 +39,8 @@ Partial Public Class frmGDS
         If textArr.Length = 2 Then
             sCmd = ReadVPCmd(xmlNav, sPart, sSuffix, 1)
         Else
-            iTime = CType(textArr(2), Integer)
-            sCmd = ReadVPCmd(xmlNav, sPart, sSuffix, iTime)
+            iStep = CType(textArr(2), Integer)
+            sCmd = ReadVPCmd(xmlNav, sPart, sSuffix, iStep)
         End If
 
         If sCmd = "" Then Exit Sub
@@ -727,7 +727,7 @@ Partial Public Class frmGDS
     End Sub
     Private Sub PlotLMCH(ByVal trace As CTrace)
         Dim source(2000000) As Double
-        Dim Height, Depth, TimeScale, TimeDelay, VertScale As Double
+        Dim dMax, dMin, TimeScale, TimeDelay, VertScale As Double
         Dim Length, ChID, j, PosVert As Integer
         Dim sSource As String
         Dim xRange As Range
@@ -755,19 +755,19 @@ Partial Public Class frmGDS
         source(Length) = source(Length - 1)
 
         ' The Y range covers the eight screen divisions, four on each side of zero.
-        Depth = -4 * VertScale
-        Height = 4 * VertScale
+        dMin = -4 * VertScale
+        dMax = 4 * VertScale
 
         ' The time axis is centred on the horizontal position. Length 1,000,000 at 1e-6 s per
         ' sample spans 1 s, from -0.5 s to +0.5 s around TimeDelay.
         waveLongMemory.Plots(ChID).PlotY(source, offset, Length, -1 * (Length * TimeScale / 2) + TimeDelay, TimeScale)
-        YRange = New Range(Depth, Height)
+        YRange = New Range(dMin, dMax)
         waveLongMemory.Plots(ChID).YAxis.Range = YRange
         YRange = Nothing
 
-        Depth = Length * -1 * TimeScale / 2 + TimeDelay
-        Height = Length * TimeScale / 2 + TimeDelay
-        xRange = New Range(Depth, Height)
+        dMin = Length * -1 * TimeScale / 2 + TimeDelay
+        dMax = Length * TimeScale / 2 + TimeDelay
+        xRange = New Range(dMin, dMax)
 
         ' The X range is applied through plot 0's X axis whichever channel was just plotted.
         waveLongMemory.Plots(0).XAxis.Range = xRange
@@ -793,7 +793,7 @@ Partial Public Class frmGDS
         min = waveLongMemory.XAxes(0).Range.Minimum
 
         waveLongMemory.InteractionModeDefault = GraphDefaultInteractionMode.ZoomXY
-        Dim OldDelta As Double
+        Dim dDelta As Double
 
         If waveLongMemory.Plots(0).Visible Then
             ' The cursors start at a quarter and three quarters of the visible X span.
@@ -809,8 +809,8 @@ Partial Public Class frmGDS
             lblDelta.Visible = True
             ' The delta is cursor 0 minus cursor 1, so it starts negative. A span of 0 to 1 s
             ' gives -0.5.
-            OldDelta = waveLongMemory.Cursors(0).XPosition - waveLongMemory.Cursors(1).XPosition
-            lblDelta.Text = String.Format("{0:E}", OldDelta)
+            dDelta = waveLongMemory.Cursors(0).XPosition - waveLongMemory.Cursors(1).XPosition
+            lblDelta.Text = String.Format("{0:E}", dDelta)
             lblDelta.Visible = True
         Else
 
