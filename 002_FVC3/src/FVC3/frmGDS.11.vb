@@ -692,8 +692,8 @@ Partial Public Class frmGDS
         Dim iIdx As Integer
         Try
             Dim sAry() As String
-            Dim sAryRWLF() As String
-            Dim sRWLF As String
+            Dim sLines() As String
+            Dim sLine As String
             Dim sFile As String
             dlgOpen.FileName = ""
             dlgOpen.Filter = "TXT (*.txt)|*.txt"
@@ -706,13 +706,13 @@ Partial Public Class frmGDS
             sReader.Close()
 
             ' Only CRLF splits lines, so a file that uses LF alone is read as one line.
-            sAryRWLF = Split(sChk, vbCrLf)
+            sLines = Split(sChk, vbCrLf)
             ' New rows are appended after existing ones. This relies on g_iCmdCnt equalling the
             ' current item count in lsvCmd.
             iIdx = g_iCmdCnt
-            For Each sRWLF In sAryRWLF
-                If sRWLF.Length > 0 Then
-                    sAry = Split(sRWLF, "^")
+            For Each sLine In sLines
+                If sLine.Length > 0 Then
+                    sAry = Split(sLine, "^")
 
                     lsvCmd.Items.Add(sAry(0))
                     For j As Integer = 1 To 3
