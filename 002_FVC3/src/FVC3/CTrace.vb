@@ -420,13 +420,13 @@ Public Class CTrace
         Dim n As Integer
         Dim str As String
         Dim strData As String
-        Dim strName As String
+        Dim strHeader As String
 
         rValue = False
 
 
-        strName = m_strStatus
-        strName = strName.Replace("Fast", "Detail")
+        strHeader = m_strStatus
+        strHeader = strHeader.Replace("Fast", "Detail")
 
         n = ReadStatusInfo("Memory Length")
         dPeriod = ReadStatusInfo("Sampling Period")
@@ -440,7 +440,7 @@ Public Class CTrace
 
         Dim sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
 
-        sw.Write(strName.Trim)
+        sw.Write(strHeader.Trim)
         sw.Write(ChrW(13) + ChrW(10))
 
         For i = 1 To m_iSourceDataLen
