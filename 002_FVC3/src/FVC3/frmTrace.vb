@@ -25,7 +25,7 @@ Public Class frmTrace
         Dim dSourceData As Double
         Dim dMax As Double
         Dim dMin As Double
-        Dim dPeak As Double
+        Dim dPad As Double
         Dim i As Integer
         Dim j As Integer = 0
         Dim k As Integer = 0
@@ -62,10 +62,10 @@ Public Class frmTrace
 
         ' Pads the range by a quarter of the span on each side. For example, samples from -2 to 2
         ' give a span of 4, a pad of 1, and an axis from -3 to 3.
-        dPeak = (dMax - dMin) * 0.25
+        dPad = (dMax - dMin) * 0.25
 
-        dMin = dMin - dPeak
-        dMax = dMax + dPeak
+        dMin = dMin - dPad
+        dMax = dMax + dPad
 
         ' Copies the neighbouring values into both end slots, so the plotted points 0 to
         ' iPointNum-1 hold no unset value.
