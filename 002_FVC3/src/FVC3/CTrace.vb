@@ -445,13 +445,11 @@ Public Class CTrace
 
         For i = 1 To m_iSourceDataLen
             dT = (-1 * n / 2 + i - 1) * dPeriod + dHP
-            str = dT.ToString()
             str = String.Format("{0:E}", dT)
             dV = m_dSource(i - 1) * dVS / 25
-            strData = dV.ToString()
 
             ' Two decimals at most, so 0.5 V is written as 5E-1.
-            strData = String.Format(dV.ToString("0.##E+0"))
+            strData = dV.ToString("0.##E+0")
             sw.Write(str + "," + strData + "," + ChrW(13) + ChrW(10))
 
         Next
