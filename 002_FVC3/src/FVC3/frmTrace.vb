@@ -22,13 +22,10 @@ Public Class frmTrace
     Private Sub LoadTrace()
 
         Dim pdSource(2000000) As Double
-        Dim dSourceData As Double
         Dim dMax As Double
         Dim dMin As Double
         Dim dPad As Double
         Dim i As Integer
-        Dim j As Integer = 0
-        Dim k As Integer = 0
         Dim iPointNum As Integer
         Dim dSample As Double
         Dim dVScale As Double
