@@ -12,9 +12,8 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Sub UpdateTimeBase(ByVal index As Integer, ByVal iDataLen As Integer)
         Dim dTime, dPeriod As Double
-        Dim iScopeDataLen, iDataLenTmp As Integer
+        Dim iScopeDataLen As Integer
         Dim cSampleRate, cHScale As Single
-        iDataLenTmp = g_TraceCollection(index + 1).DataLen
         iScopeDataLen = g_TraceCollection(index + 1).ScopeDataLen
         ' Scales the scope's horizontal scale by the shown share of the scope record. For example,
         ' 500 of 2500 points with a scale of 1e-3 gives 0.2 * 1e-3 = 2e-4.
@@ -38,8 +37,6 @@ Partial Public Class frmGDS
     Private Sub RedrawAllPlot()
         Dim dWave(25000) As Double
         Dim i, j, k As Integer
-        Dim AddOffset As Integer
-        AddOffset = 0
         For i = 0 To g_TraceCollection.Count - 1
             ' With cbPosition checked, each trace's stored offset is overwritten with its source
             ' position, so earlier manual moves are lost.
@@ -57,7 +54,7 @@ Partial Public Class frmGDS
                 k = g_TraceCollection(i + 1).DataLen
                 dWave = g_TraceCollection(i + 1).GetData(CTrace.TraceMode.g_General)
             End If
-            PlotCH(i, j + AddOffset, k, dWave)
+            PlotCH(i, j, k, dWave)
             UpdateTimeBase(i, k)
             lsvStatus.Items(i).SubItems(3).Text = GetDsoValue(i, j) + "V"
         Next

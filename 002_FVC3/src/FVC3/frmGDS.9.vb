@@ -236,12 +236,10 @@ Partial Public Class frmGDS
 
             Dim iTop As Integer
             Dim iDown As Integer
-            Dim limit As Integer
 
 
             iTop = 98
             iDown = -98
-            limit = iTop - iDown
             ' Positions at or beyond ±98 are not shown on the track bar. Division 13 (top) or 12
             ' (bottom) is pinned at the edge in the trace colour as a marker, and the label
             ' carries the true value.
