@@ -199,11 +199,7 @@ Repeat:
 
 
     Private Sub treeCmd_AfterSelect(ByVal sender As System.Object, ByVal e As System.Windows.Forms.TreeViewEventArgs) Handles treeCmd.AfterSelect
-        Dim node As TreeNode
-        Dim string1 As String
-        node = e.Node
-        string1 = node.Text
-        ReadCmd(string1)
+        ReadCmd(e.Node.Text)
     End Sub
 
     Private Sub cmdSend_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdSend.Click
@@ -219,13 +215,12 @@ Repeat:
     ''' </summary>
     Private Sub LoadCmd()
         Dim reader As XmlTextReader
-        Dim iCnt, iCmd, level As Integer
+        Dim iCnt, level As Integer
 
 
         reader = g_DSO.getXmlCmd()
 
         iCnt = 0
-        iCmd = 0
         level = 0
         treeCmd.Nodes.Clear()
         treeCmd.Nodes.Add("DSO Command")
@@ -243,10 +238,8 @@ Repeat:
                             Case 1
                                 treeCmd.Nodes(0).Nodes.Add(reader.Name)
                                 iCnt = iCnt + 1
-                                iCmd = 0
                             Case 2
                                 treeCmd.Nodes(0).Nodes(iCnt - 1).Nodes.Add(reader.Name)
-                                iCmd = iCmd + 1
                             Case Else
 
                         End Select
@@ -412,13 +405,12 @@ Repeat:
     ''' CRLF. The value, type and description are trimmed first.
     ''' </summary>
     Private Sub pbSaveCmd_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles pbSaveCmd.Click
-        Dim strFile, strTemp As String
+        Dim strTemp As String
         Dim i, j As Integer
         Dim writter As StreamWriter
         dlgSave.Filter = "CSV?(*.txt)|*.txt"
 
         If dlgSave.ShowDialog() = System.Windows.Forms.DialogResult.OK Then
-            strFile = dlgSave.FileName
             writter = New StreamWriter(dlgSave.FileName, False, System.Text.Encoding.ASCII)
             For i = 0 To g_iCmdCnt - 1
                 strTemp = lsvCmd.Items(i).SubItems(0).Text
