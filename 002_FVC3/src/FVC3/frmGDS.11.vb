@@ -166,7 +166,6 @@ Partial Public Class frmGDS
                 File.Copy(strTmpFile, sFile, True)
                 File.Delete(strTmpFile)
                 File.Delete(Path.GetTempPath & "Temp.wme")
-                Dim fi As New FileInfo(sFile)
                 AddMsg(7)
             End If
 
@@ -358,7 +357,6 @@ Partial Public Class frmGDS
                 dbValue = dbValue * 10 ^ (iPower - 3)
                 strRet = Format(dbValue, "0.00") & "k" & strUnit
             ElseIf iPower >= 0 And iPower < 3 Then
-                dbValue = dbValue
                 strRet = Format(dbValue, "0.00") & strUnit
             ElseIf iPower >= -3 And iPower < 0 Then
                 dbValue = dbValue * 10 ^ (iPower + 3)
@@ -739,13 +737,10 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Sub VP3K()
         Dim pt As Point
-        Dim pt2 As Point
         If pbVirtualPanel.Left = 8 Then
             a = pictureDSO.Location
             c = gbRec.Location
             f = pbVirtualPanel.Location
-            pt2.X = pictureDSO.Location.X + pictureDSO.Width
-            pt2.Y = pictureDSO.Location.Y + pictureDSO.Height
 
             pt.X = 0
             pt.Y = -30
@@ -806,13 +801,10 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Sub VP()
         Dim pt As Point
-        Dim pt2 As Point
         If pbVirtualPanel.Left = 8 Then
             b = pictureDSO.Location
             d = gbRec.Location
             g = pbVirtualPanel.Location
-            pt2.X = pictureDSO.Location.X + pictureDSO.Width
-            pt2.Y = pictureDSO.Location.Y + pictureDSO.Height
 
             pt.X = 0
             pt.Y = -30

@@ -539,7 +539,7 @@ Partial Public Class frmGDS
     Private Sub ReadLongData()
         Dim bCHStatus(3) As Boolean
         Dim sCH, t As String
-        Dim j, tmp, ret, PosVert As Integer
+        Dim j, ret, PosVert As Integer
         Dim bLM As Boolean
         ' VB array bounds are upper indices, so each buffer has 2,000,001 elements. That is enough
         ' for one channel's full depth plus the extra sample PlotLMCH adds.
@@ -614,7 +614,6 @@ Partial Public Class frmGDS
             g_iTrig = 1
 
         End If
-        Dim bRdy As Boolean
         Dim sStatus As String
         If g_iTrig = 1 Then
 
@@ -624,7 +623,6 @@ Partial Public Class frmGDS
                     sCH = (k + 1).ToString
 
                     If bLM Then
-                        bRdy = False
                         ' Done before the first channel read, whichever it is, once per second,
                         ' until :ACQ:STAT returns a non-zero number; j then stays non-zero. A reply
                         ' that is not numeric makes CType throw.
@@ -647,7 +645,6 @@ Partial Public Class frmGDS
                     Else
 
                         If bLM Then
-                            bRdy = False
                             ret = g_DSO.ReadLongData(sCH, source2)
 
 
@@ -657,7 +654,6 @@ Partial Public Class frmGDS
                         oTraceCollection.Add(source2)
 
                     End If
-                    tmp = tmp + 1
 
                     sCH = (k + 1).ToString
                     PosVert = g_DSO.ReadCHPos(sCH)
@@ -733,7 +729,6 @@ Partial Public Class frmGDS
         Dim xRange As Range
         Dim YRange As Range
         Dim offset As Integer = 0
-        Dim startIdx As Integer = 0
         TimeScale = CType(trace.ReadStatusInfo("Sampling Period"), Double) 'in S
         PosVert = CType(trace.ReadStatusInfo("Vertical Position"), Integer)
         VertScale = CType(trace.ReadStatusInfo("Vertical Scale"), Double)
