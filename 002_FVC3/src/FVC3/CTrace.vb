@@ -420,13 +420,13 @@ Public Class CTrace
         Dim n As Integer
         Dim str As String
         Dim strData As String
-        Dim strName As String
+        Dim strHeader As String
 
         rValue = False
 
 
-        strName = m_strStatus
-        strName = strName.Replace("Fast", "Detail")
+        strHeader = m_strStatus
+        strHeader = strHeader.Replace("Fast", "Detail")
 
         n = ReadStatusInfo("Memory Length")
         dPeriod = ReadStatusInfo("Sampling Period")
@@ -440,18 +440,16 @@ Public Class CTrace
 
         Dim sw As StreamWriter = New StreamWriter(strFileName, False, System.Text.Encoding.ASCII)
 
-        sw.Write(strName.Trim)
+        sw.Write(strHeader.Trim)
         sw.Write(ChrW(13) + ChrW(10))
 
         For i = 1 To m_iSourceDataLen
             dT = (-1 * n / 2 + i - 1) * dPeriod + dHP
-            str = dT.ToString()
             str = String.Format("{0:E}", dT)
             dV = m_dSource(i - 1) * dVS / 25
-            strData = dV.ToString()
 
             ' Two decimals at most, so 0.5 V is written as 5E-1.
-            strData = String.Format(dV.ToString("0.##E+0"))
+            strData = dV.ToString("0.##E+0")
             sw.Write(str + "," + strData + "," + ChrW(13) + ChrW(10))
 
         Next

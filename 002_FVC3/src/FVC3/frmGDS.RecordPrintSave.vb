@@ -166,7 +166,6 @@ Partial Public Class frmGDS
                 File.Copy(strTmpFile, sFile, True)
                 File.Delete(strTmpFile)
                 File.Delete(Path.GetTempPath & "Temp.wme")
-                Dim fi As New FileInfo(sFile)
                 AddMsg(7)
             End If
 
@@ -358,7 +357,6 @@ Partial Public Class frmGDS
                 dbValue = dbValue * 10 ^ (iPower - 3)
                 strRet = Format(dbValue, "0.00") & "k" & strUnit
             ElseIf iPower >= 0 And iPower < 3 Then
-                dbValue = dbValue
                 strRet = Format(dbValue, "0.00") & strUnit
             ElseIf iPower >= -3 And iPower < 0 Then
                 dbValue = dbValue * 10 ^ (iPower + 3)
@@ -692,8 +690,8 @@ Partial Public Class frmGDS
         Dim iIdx As Integer
         Try
             Dim sAry() As String
-            Dim sAryRWLF() As String
-            Dim sRWLF As String
+            Dim sLines() As String
+            Dim sLine As String
             Dim sFile As String
             dlgOpen.FileName = ""
             dlgOpen.Filter = "TXT (*.txt)|*.txt"
@@ -706,13 +704,13 @@ Partial Public Class frmGDS
             sReader.Close()
 
             ' Only CRLF splits lines, so a file that uses LF alone is read as one line.
-            sAryRWLF = Split(sChk, vbCrLf)
+            sLines = Split(sChk, vbCrLf)
             ' New rows are appended after existing ones. This relies on g_iCmdCnt equalling the
             ' current item count in lsvCmd.
             iIdx = g_iCmdCnt
-            For Each sRWLF In sAryRWLF
-                If sRWLF.Length > 0 Then
-                    sAry = Split(sRWLF, "^")
+            For Each sLine In sLines
+                If sLine.Length > 0 Then
+                    sAry = Split(sLine, "^")
 
                     lsvCmd.Items.Add(sAry(0))
                     For j As Integer = 1 To 3
@@ -739,13 +737,10 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Sub VP3K()
         Dim pt As Point
-        Dim pt2 As Point
         If pbVirtualPanel.Left = 8 Then
             ptPicture3K = pictureDSO.Location
             ptRec3K = gbRec.Location
             ptVPButton3K = pbVirtualPanel.Location
-            pt2.X = pictureDSO.Location.X + pictureDSO.Width
-            pt2.Y = pictureDSO.Location.Y + pictureDSO.Height
 
             pt.X = 0
             pt.Y = -30
@@ -806,13 +801,10 @@ Partial Public Class frmGDS
     ''' </summary>
     Private Sub VP()
         Dim pt As Point
-        Dim pt2 As Point
         If pbVirtualPanel.Left = 8 Then
             ptPicture1K = pictureDSO.Location
             ptRec1K = gbRec.Location
             ptVPButton1K = pbVirtualPanel.Location
-            pt2.X = pictureDSO.Location.X + pictureDSO.Width
-            pt2.Y = pictureDSO.Location.Y + pictureDSO.Height
 
             pt.X = 0
             pt.Y = -30
